@@ -1,0 +1,97 @@
+''' <summary>
+''' Base for printable reports. Subclasses lay out the pages; with the internal document this class
+''' owns a portrait PrintDocument with 50-unit margins, which is half an inch in hundredths of an
+''' inch.
+''' </summary>
+Public MustInherit Class PrintBase
+
+#Region "Properties"
+
+    Protected PD As System.Drawing.Printing.PrintDocument
+
+    Protected m_intCurrentPage As Integer
+    Protected m_intTotalPages As Integer
+
+    Protected m_intPageToPrint As Integer
+    Protected m_blnUseInternalPrintDocument As Boolean
+
+#End Region
+
+    Public Event PageCountUpdated(ByVal intTotalPages As Integer)
+
+    Friend MustOverride Sub OnPrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+
+    Friend MustOverride Sub OnEndPrint(sender As Object, e As System.Drawing.Printing.PrintEventArgs)
+    Friend MustOverride Sub OnBeginPrint(sender As Object, e As System.Drawing.Printing.PrintEventArgs)
+
+#Region "Methods"
+
+    Protected Sub New(ByVal blnUseInternalPrintDocument As Boolean)
+
+        m_blnUseInternalPrintDocument = blnUseInternalPrintDocument
+
+        If blnUseInternalPrintDocument = True Then
+
+            PD = New System.Drawing.Printing.PrintDocument()
+
+            PD.DefaultPageSettings.Landscape = False
+
+            PD.DefaultPageSettings.Margins.Bottom = 50
+            PD.DefaultPageSettings.Margins.Top = 50
+            PD.DefaultPageSettings.Margins.Left = 50
+            PD.DefaultPageSettings.Margins.Right = 50
+
+        End If
+
+        ' -1 means print every page. Any other value is the zero-based index of the only page to
+        ' draw.
+        m_intPageToPrint = -1
+
+    End Sub
+
+    Protected Overridable Sub ResetPrint()
+        m_intCurrentPage = 0
+        m_intTotalPages = 0
+    End Sub
+
+    ''' <summary>
+    ''' Zero-based, so 0 selects the first page. It is compared with the number of pages already
+    ''' laid out, not with a one-based page number.
+    ''' </summary>
+    Public WriteOnly Property PageToPrint() As Integer
+        Set(ByVal value As Integer)
+            m_intPageToPrint = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Nothing when the instance was built without the internal document.
+    ''' </summary>
+    Public ReadOnly Property Document() As System.Drawing.Printing.PrintDocument
+        Get
+            Return PD
+        End Get
+    End Property
+
+    Protected Sub PrintFooter(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+
+        ' m_intTotalPages is the zero-based index of the current page only until the subclass
+        ' advances the count, so the footer matches only when drawn before that.
+        If m_intPageToPrint = -1 OrElse m_intPageToPrint = m_intTotalPages Then
+            Dim strFooter As String
+            Dim fntFooter As New System.Drawing.Font("COURIER NEW", 7, FontStyle.Bold)
+            ' The box starts 25 units above the bottom margin and always ends at the page's bottom
+            ' edge. Example: page height 1100 and margin bottom 1050 give y 1025 and height 75.
+            e.Graphics.DrawString(m_intCurrentPage & "|Page", fntFooter, System.Drawing.Brushes.Gray, New System.Drawing.RectangleF(e.MarginBounds.X, e.MarginBounds.Y + e.MarginBounds.Height - 25, e.MarginBounds.Width, e.PageBounds.Height + 25 - (e.MarginBounds.Height + e.MarginBounds.Y)))
+
+            strFooter = "Printed From BradaRen Client v" & My.Application.Info.Version.ToString & vbNewLine & "This report may appear to have missing or incorrect data due to differences in conformance to the same standards by insurance companies.  If you find what appears to be any incorrect data, please contact us so that we can make any necessary adjustments."
+
+            ' Shifted 50 units right to clear the page label drawn at the left.
+            e.Graphics.DrawString(strFooter, fntFooter, System.Drawing.Brushes.DarkGray, New System.Drawing.RectangleF(e.MarginBounds.X + 50, e.MarginBounds.Y + e.MarginBounds.Height - 25, e.MarginBounds.Width - 50, e.PageBounds.Height + 25 - (e.MarginBounds.Height + e.MarginBounds.Y)))
+        End If
+
+    End Sub
+
+#End Region
+
+End Class
