@@ -120,7 +120,8 @@ Public Class ReadOnlyComboBox
 
  Protected Overrides Sub OnDropDownStyleChanged(ByVal e As EventArgs)
   MyBase.OnDropDownStyleChanged(e)
-  _internalTextBox.Text = Text
+  ' Mono's ComboBox sets its style in its own constructor, before the text box exists.
+  If _internalTextBox IsNot Nothing Then _internalTextBox.Text = Text
  End Sub
 
  Protected Overrides Sub OnFontChanged(ByVal e As EventArgs)

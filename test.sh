@@ -1,0 +1,24 @@
+#!/usr/bin/env bash
+# Builds every part (BradaRen.slnx) and runs every test project under Mono and Xvfb.
+# Its last line counts the tests: "N passed, N failed".
+set -u
+cd "$(dirname "$0")"
+export MONO_IOMAP=all LANG=en_US.UTF-8
+dotnet build BradaRen.slnx -c Release -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
+bash stubs/printer.sh >/dev/null 2>&1 || true
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+rm -rf TestResults && mkdir -p TestResults
+status=0
+for dll in Tests/*/bin/Release/net48/*.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+done
+python3 - <<'PY'
+import glob, xml.etree.ElementTree as ET
+p = f = 0
+for x in glob.glob('TestResults/*.xml'):
+    for a in ET.parse(x).getroot().iter('assembly'):
+        p += int(a.get('passed', 0)); f += int(a.get('failed', 0)) + int(a.get('errors', 0))
+print(f"{p} passed, {f} failed")
+PY
+exit $status
