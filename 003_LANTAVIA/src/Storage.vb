@@ -22,9 +22,17 @@ Public Class Storage : Implements IDisposable
 #End Region
 
 #Region "Public Members"
+  ''' <summary>
+  ''' Shared, IsolatedStorage, Actual and Source are the client's names for the one store its
+  ''' account folders live in: files written through one are read through another.
+  ''' </summary>
   Enum StorageLocations As Integer
     User = 0
     Machine = 1
+    [Shared] = User
+    IsolatedStorage = User
+    Actual = User
+    Source = User
   End Enum
 #End Region
 
@@ -56,9 +64,8 @@ Public Class Storage : Implements IDisposable
   End Property
   Public ReadOnly Property RootDirectory() As String
     Get
-      ' This reads a non-public member by name. If the runtime exposes no such property, MyProp
-      ' is Nothing and the next line throws.
-      Dim MyProp As Reflection.PropertyInfo = m_IStorageFile.GetType.GetProperty("RootDirectory", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+      ' This reads a non-public member by name: RootDirectory on .NET Framework, Root on Mono.
+      Dim MyProp As Reflection.PropertyInfo = If(m_IStorageFile.GetType.GetProperty("RootDirectory", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic), m_IStorageFile.GetType.GetProperty("Root", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic))
       Return MyProp.GetValue(m_IStorageFile, Nothing).ToString
     End Get
   End Property
@@ -111,11 +118,11 @@ Public Class Storage : Implements IDisposable
     ' Overwrite replaces the whole existing tree rather than merging into it.
     If blnOverwrite AndAlso DirectoryExists(strDestination) Then DeleteDirectory(strDestination)
     Try
-      m_IStorageFile.CreateDirectory(strDestination)
-      For Each strDirectory As String In m_IStorageFile.GetDirectoryNames(String.Format("{0}*.*", strSource))
+      m_IStorageFile.CreateDirectory(StorePath(strDestination))
+      For Each strDirectory As String In m_IStorageFile.GetDirectoryNames(StorePath(String.Format("{0}*.*", strSource)))
         CopyDirectory(strSource & strDirectory, strDestination & strDirectory, blnOverwrite)
       Next
-      For Each strFile As String In m_IStorageFile.GetFileNames(String.Format("{0}*.*", strSource))
+      For Each strFile As String In m_IStorageFile.GetFileNames(StorePath(String.Format("{0}*.*", strSource)))
         ' No overwrite is needed, because the destination folder was created empty just above.
         CopyFile(strSource & strFile, strDestination & strFile)
       Next
@@ -140,20 +147,20 @@ Public Class Storage : Implements IDisposable
     strDirectory = FixPath(strDirectory, True)
     ' Creating an existing directory does nothing.
     If DirectoryExists(strDirectory) Then Return
-    m_IStorageFile.CreateDirectory(strDirectory)
+    m_IStorageFile.CreateDirectory(StorePath(strDirectory))
   End Sub
   Public Sub DeleteDirectory(ByVal strDirectory As String)
     strDirectory = FixPath(strDirectory, True)
     ' A missing directory is not an error.
     If Not DirectoryExists(strDirectory) Then Return
     ' Children are removed first, because the store only deletes empty directories.
-    For Each strSubDirectory As String In m_IStorageFile.GetDirectoryNames(String.Format("{0}*.*", strDirectory))
+    For Each strSubDirectory As String In m_IStorageFile.GetDirectoryNames(StorePath(String.Format("{0}*.*", strDirectory)))
       DeleteDirectory(strDirectory & strSubDirectory)
     Next
-    For Each strFile As String In m_IStorageFile.GetFileNames(String.Format("{0}*.*", strDirectory))
+    For Each strFile As String In m_IStorageFile.GetFileNames(StorePath(String.Format("{0}*.*", strDirectory)))
       DeleteFile(strDirectory & strFile)
     Next
-    m_IStorageFile.DeleteDirectory(strDirectory)
+    m_IStorageFile.DeleteDirectory(StorePath(strDirectory))
   End Sub
   Public Function DirectoryExists(ByVal strDirectory As String) As Boolean
     Try
@@ -161,7 +168,7 @@ Public Class Storage : Implements IDisposable
       If strDirectory = "\" Then Return True
       ' The parent is listed and its entries are compared with the last segment, ignoring case.
       ' For "\A\B\", the parent is "\A\" and the name is "B".
-      Dim astrDirectories() As String = m_IStorageFile.GetDirectoryNames(String.Format("{0}*.*", GetParentPath(strDirectory)))
+      Dim astrDirectories() As String = m_IStorageFile.GetDirectoryNames(StorePath(String.Format("{0}*.*", GetParentPath(strDirectory))))
       For Each strSubDirectory As String In astrDirectories
         If strSubDirectory.ToLower = GetFileName(strDirectory.Substring(0, strDirectory.Length - 1)).ToLower Then Return True
       Next
@@ -176,7 +183,7 @@ Public Class Storage : Implements IDisposable
   Public Function GetDirectories(ByVal strDirectory As String, ByVal strFilter As String) As String()
     Dim MyList As New Generic.List(Of String)
     strDirectory = FixPath(strDirectory, True)
-    For Each strSubDirectory As String In m_IStorageFile.GetDirectoryNames(strDirectory & strFilter)
+    For Each strSubDirectory As String In m_IStorageFile.GetDirectoryNames(StorePath(strDirectory & strFilter))
       ' Results are full paths with a trailing backslash, sorted with the default string
       ' comparer.
       MyList.Add(FixPath(strDirectory & strSubDirectory, True))
@@ -234,14 +241,14 @@ Public Class Storage : Implements IDisposable
     strPath = FixPath(strPath, False)
     ' Deleting a missing file is silently ignored.
     If Not FileExists(strPath) Then Return
-    m_IStorageFile.DeleteFile(strPath)
+    m_IStorageFile.DeleteFile(StorePath(strPath))
   End Sub
   Public Function FileExists(ByVal strPath As String) As Boolean
     Try
       strPath = FixPath(strPath, False)
       ' The path itself serves as the search pattern, and the match ignores case. Errors report
       ' False.
-      Dim astrFiles() As String = m_IStorageFile.GetFileNames(strPath)
+      Dim astrFiles() As String = m_IStorageFile.GetFileNames(StorePath(strPath))
       For Each strFile As String In astrFiles
         If strFile.ToLower = GetFileName(strPath).ToLower Then Return True
       Next
@@ -265,7 +272,7 @@ Public Class Storage : Implements IDisposable
         MyList.AddRange(GetFiles(strSubDirectory, strFilter, SearchOption.AllDirectories))
       Next
     End If
-    For Each strFile As String In m_IStorageFile.GetFileNames(strDirectory & strFilter)
+    For Each strFile As String In m_IStorageFile.GetFileNames(StorePath(strDirectory & strFilter))
       MyList.Add(strDirectory & strFile)
     Next
     MyList.Sort()
@@ -285,7 +292,7 @@ Public Class Storage : Implements IDisposable
   End Function
   Public Function GetStream(ByVal strPath As String, ByVal fMode As FileMode, ByVal fAccess As FileAccess, ByVal fShare As FileShare, ByVal intBufferSize As Integer) As IsolatedStorageFileStream
     ' The caller owns the returned stream and must dispose it.
-    Return New IsolatedStorageFileStream(strPath, fMode, fAccess, fShare, intBufferSize, m_IStorageFile)
+    Return New IsolatedStorageFileStream(StorePath(strPath), fMode, fAccess, fShare, intBufferSize, m_IStorageFile)
   End Function
 
   Public Function GetStreamWriter(ByVal strPath As String) As StreamWriter
@@ -320,6 +327,13 @@ Public Class Storage : Implements IDisposable
 #End Region
 
 #Region "Private Methods"
+  ''' <summary>
+  ''' The form the store itself is given: relative, with forward slashes. "\A\f.txt" gives "A/f.txt",
+  ''' which Mono reads as a path inside the store where it takes "\A\f.txt" as one name.
+  ''' </summary>
+  Private Function StorePath(ByVal strPath As String) As String
+    Return strPath.TrimStart("\"c).Replace("\", "/")
+  End Function
   ''' <summary>
   ''' This adds a leading backslash, plus a trailing one for directories. For example, "Logs" as a
   ''' directory becomes "\Logs\", and "a.txt" as a file becomes "\a.txt". Forward slashes are left

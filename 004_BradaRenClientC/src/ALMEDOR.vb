@@ -32,7 +32,7 @@ Public Class ALMEDOR
     Private Shared _lock As New Object()
 
     '///Module scope or Publicly scoped
-    Friend Shared Settings As Settings
+    Friend Shared Settings As AccountSettings
     Friend Shared AccountConfig As AccountConfiguration = Nothing
     Friend Shared CurrentAccount As Account = Nothing
 
@@ -231,6 +231,7 @@ Public Class ALMEDOR
         Invalid = 0
         SelmeTor = 1
         Other = 2
+        SammyUSA = 3                                    ' Not served by this client
     End Enum
 
 #End Region
@@ -302,14 +303,14 @@ Public Class ALMEDOR
                         Environment.Exit(ALMEDOR.g_intReturnCode)
                     Else
                         CurrentAccount = frmSelect.SelectedAccount
-                        Settings = New Settings(CurrentAccount.Name)
+                        Settings = New AccountSettings(CurrentAccount.Name)
                     End If
                 End Using
 
             End If
 
         Else
-            Settings = New Settings(CurrentAccount)
+            Settings = New AccountSettings(CurrentAccount)
         End If
 
     End Sub

@@ -76,7 +76,7 @@ Public Class FileTransfer
     Public Sub UploadFile(strFile As String, intIndex As Integer, intCount As Integer, ByRef strResponse As String)
 
         Dim upstrm As FileStream
-        Dim prox As Net.IWebProxy = Nothing
+        Dim prox As System.Net.IWebProxy = Nothing
 
         Try
 
@@ -145,7 +145,7 @@ Public Class FileTransfer
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub m_WSFileUL_TransferError(sender As Object, e As ErrorEventArgs) Handles m_WSFileUL.TransferError
+    Private Sub m_WSFileUL_TransferError(sender As Object, e As WSFileTransfer.ErrorEventArgs) Handles m_WSFileUL.TransferError
 
         ' Event fired when a transfer error has occurred
         m_strResponse = "ERR|" & e.GetException().Message
@@ -201,7 +201,7 @@ Public Class FileTransfer
 
     Public Sub DownloadFile(stmFile As Stream, strFileName As String, FileType As WebMedXpressV2.FileTypes, intIndex As Integer, intCount As Integer, ByRef strResponse As String)
 
-        Dim prox As Net.IWebProxy = Nothing
+        Dim prox As System.Net.IWebProxy = Nothing
 
         Try
 
@@ -269,7 +269,7 @@ Public Class FileTransfer
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub m_WSFileDL_Error(sender As Object, e As ErrorEventArgs) Handles m_WSFileDL.TransferError
+    Private Sub m_WSFileDL_Error(sender As Object, e As WSFileTransfer.ErrorEventArgs) Handles m_WSFileDL.TransferError
 
         ' Event fired when a transfer error has occurred
         m_strResponse = "ERR|" & e.GetException().Message

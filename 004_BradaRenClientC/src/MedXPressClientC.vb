@@ -1450,7 +1450,7 @@ Class MedXPressClientC
         Return Results.Success
     End Function
 
-    Private Shared Function SwapOutSubmitter(ByRef strData As String, ByRef mceSub As Settings.MCESubmitter) As Boolean
+    Private Shared Function SwapOutSubmitter(ByRef strData As String, ByRef mceSub As AccountSettings.MCESubmitter) As Boolean
         Dim strTemp As String
         Dim aData As String()
         Dim aSeg As String()
@@ -2340,7 +2340,7 @@ Class MedXPressClientC
     <STAThread>
     Public Shared Sub Main(strArgs() As String)
         Dim strAcct As String = Nothing
-        For i As Integer = 1 To strArgs.Length - 1
+        For i As Integer = 0 To strArgs.Length - 1
             If strArgs(i).ToLower = "/a" AndAlso i + 1 < strArgs.Length Then
                 strAcct = strArgs(i + 1).ToUpper()
             End If

@@ -2,9 +2,12 @@ Imports System.Xml.Serialization
 
 ''' <summary>
 ''' Per-account options, stored as XML at \MedXpress.Client\&lt;decrypted account
-''' name&gt;\Settings.xml in user isolated storage.
+''' name&gt;\Settings.xml in user isolated storage. The class is named apart from the field
+''' ALMEDOR.Settings that holds the current account's options, so that Settings.X reaches the
+''' field; the files keep the root element Settings.
 ''' </summary>
-Public Class Settings
+<XmlRoot("Settings")>
+Public Class AccountSettings
     Public Class Maintenance
         Public Property Active As Boolean
         Public Property Start As DateTime
@@ -154,11 +157,11 @@ Public Class Settings
         Load()
     End Sub
 
-    Public Sub New(setSettings As Settings)
+    Public Sub New(setSettings As AccountSettings)
         Initialize(setSettings)
     End Sub
 
-    Private Sub Initialize(setSettings As Settings)
+    Private Sub Initialize(setSettings As AccountSettings)
         ' Copies the reference of every public instance property, so both objects share the same
         ' Maintenance, dictionary and EncryptedString instances. Every public instance property
         ' must stay writable and non-indexed or SetValue fails.
@@ -176,13 +179,13 @@ Public Class Settings
             ' FileMode.Create truncates an existing file, so a shorter XML leaves no old content
             ' behind.
             Using myStream As System.IO.IsolatedStorage.IsolatedStorageFileStream = stoTemp.GetStream("\MedXpress.Client\" & AccountName.Decrypted & "\Settings.xml", IO.FileMode.Create, IO.FileAccess.ReadWrite)
-                Call XML.SerializeXML(Of Settings)(myStream, Me) 'serialize the new settings object to the file.
+                Call XML.SerializeXML(Of AccountSettings)(myStream, Me) 'serialize the new settings object to the file.
             End Using
         End Using
     End Sub
 
     Public Sub Load()
-        Dim setSettings As Settings
+        Dim setSettings As AccountSettings
         Using stoTemp As New LANTAVIA.Storage(LANTAVIA.Storage.StorageLocations.User)
             If Not stoTemp.FileExists("\MedXpress.Client\" & AccountName.Decrypted & "\Settings.xml") Then
                 'Settings file doesn't exist yet. Create one with default values.
@@ -191,7 +194,7 @@ Public Class Settings
                 Return
             End If
             Using myStream As System.IO.IsolatedStorage.IsolatedStorageFileStream = stoTemp.GetStream("\MedXpress.Client\" & AccountName.Decrypted & "\Settings.xml", IO.FileMode.Open, IO.FileAccess.Read)
-                setSettings = XML.DeSerializeXML(Of Settings)(myStream)
+                setSettings = XML.DeSerializeXML(Of AccountSettings)(myStream)
             End Using
         End Using
         ' Replaces every property on this instance with the stored values, AccountName included.

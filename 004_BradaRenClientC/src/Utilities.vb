@@ -46,6 +46,13 @@ Public Class AppUtil
         Return strInput
     End Function
 
+    ''' <summary>
+    ''' Proxy credentials are kept in the settings file encrypted the way the account name is.
+    ''' </summary>
+    Friend Shared Function EncryptPassword(strValue As String) As String
+        Return New EncryptedString(strValue, False).Encrypted
+    End Function
+
 #End Region
 
 #Region "File Utilities"

@@ -183,7 +183,7 @@ Public Class EncryptedString
     End Sub
 
 
-    <Xml.Serialization.XmlIgnore()>
+    <System.Xml.Serialization.XmlIgnore()>
     Public Property Decrypted() As String
         Get
             '   Decrypted property returns the string value of the EncryptedString
@@ -223,7 +223,7 @@ Public Class EncryptedString
         End Set
     End Property
 
-    <Xml.Serialization.XmlIgnore()>
+    <System.Xml.Serialization.XmlIgnore()>
     Public ReadOnly Property RC4Encrypted() As String
         Get
             '   Returns RC4-encrypted string

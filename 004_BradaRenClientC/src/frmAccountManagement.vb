@@ -148,7 +148,7 @@ Public Class frmAccountManagement
     End Function
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
-        Dim setAddition As Settings
+        Dim setAddition As AccountSettings
         Using objWizard As New frmSetupWizard
             If objWizard.ShowDialog = Windows.Forms.DialogResult.Yes Then
                 setAddition = objWizard.Settings
@@ -228,7 +228,7 @@ Public Class frmAccountManagement
             ' The account comes from the Tag of the button's panel, which holds for both the
             ' designer panel and the duplicates.
             Dim accTarget As Account = CType(sender, Button).Parent.Tag
-            Dim setTarget As New Settings(accTarget)
+            Dim setTarget As New AccountSettings(accTarget)
             'Verify account ownership
             Using frmCurr As New frmPassword(setTarget.AccountSerial.Decrypted)
                 If frmCurr.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then

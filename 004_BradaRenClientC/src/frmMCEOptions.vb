@@ -9,8 +9,8 @@ Public Class frmMCEOptions
         Try
             ' The dictionary is keyed by the old MCE number, so each old number can map to only
             ' one NGS number.
-            If Not ALMEDOR.Settings.MCESubmitters.ContainsKey(Me.txtMCESubmitter.Text) AndAlso Not ALMEDOR.Settings.MCESubmitters.ContainsValue(New Settings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text)) Then
-                ALMEDOR.Settings.MCESubmitters.Add(Me.txtMCESubmitter.Text, New Settings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text))
+            If Not ALMEDOR.Settings.MCESubmitters.ContainsKey(Me.txtMCESubmitter.Text) AndAlso Not ALMEDOR.Settings.MCESubmitters.ContainsValue(New AccountSettings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text)) Then
+                ALMEDOR.Settings.MCESubmitters.Add(Me.txtMCESubmitter.Text, New AccountSettings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text))
             Else
                 MessageBox.Show("This Submitter Switch already exists.")
             End If
@@ -40,8 +40,8 @@ Public Class frmMCEOptions
 
     Private Sub lstSubmitterSwitch_MouseDown(sender As Object, e As MouseEventArgs) Handles lstSubmitterSwitch.MouseDown
         ' Only bound pairs can be cast below. Removal acts on the current selection.
-        If e.Button = Windows.Forms.MouseButtons.Right AndAlso lstSubmitterSwitch.SelectedItem IsNot Nothing AndAlso lstSubmitterSwitch.SelectedItem.GetType Is GetType(KeyValuePair(Of String, Settings.MCESubmitter)) Then
-            If MessageBox.Show("This submitter will no longer be switched when you send claims. Are you sure you want to delete the option '" & CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, Settings.MCESubmitter)).Value.ToString & "'?",
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso lstSubmitterSwitch.SelectedItem IsNot Nothing AndAlso lstSubmitterSwitch.SelectedItem.GetType Is GetType(KeyValuePair(Of String, AccountSettings.MCESubmitter)) Then
+            If MessageBox.Show("This submitter will no longer be switched when you send claims. Are you sure you want to delete the option '" & CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, AccountSettings.MCESubmitter)).Value.ToString & "'?",
                                "Remove " + lstSubmitterSwitch.SelectedItem.ToString + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                 ALMEDOR.Settings.MCESubmitters.Remove(CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, Settings.MCESubmitter)).Key)
                 Me.lstSubmitterSwitch.SuspendLayout()

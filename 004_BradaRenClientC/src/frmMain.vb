@@ -226,7 +226,7 @@ Public Class frmMain
         ' One invalid file is enough to set the validation-failed bit in the return code and show
         ' the warning button. The bit is ORed in so other return-code bits are kept.
         For Each mx As MX_FILE In arlFiles
-            If mx.ValidStatus <> CheckResults.Success Then
+            If mx.ValidStatus <> FileValidationResults.Success Then
                 g_intReturnCode = g_intReturnCode Or SilentReturnCodes.FileValidationFailed
                 btnBadFiles.Visible = True
                 Exit For
@@ -780,7 +780,7 @@ Public Class frmMain
             ' Ignores the "No Files to Upload" placeholder.
             If lstUpload.SelectedItem.GetType Is GetType(MX_FILE) Then
                 Dim mx As MX_FILE = CType(lstUpload.SelectedItem, MX_FILE)
-                If mx.ValidStatus <> CheckResults.Success Then
+                If mx.ValidStatus <> FileValidationResults.Success Then
                     ' Invalid files show why they were rejected. Valid ones show their full path.
                     frmFLMsgBox.FLMsgBox("Problem Description: " & mx.RejectReason, mx.Name, "OK", True, False)
                 Else
@@ -957,7 +957,7 @@ Public Class frmMain
             frmW.Show(Me)
             CurrentAccount = CType(tscmbAccounts.SelectedItem, Account)
             ' Settings are rebuilt for the chosen account before Startup reads them.
-            ALMEDOR.Settings = New Settings(CurrentAccount)
+            ALMEDOR.Settings = New AccountSettings(CurrentAccount)
             Startup(False)
         End Using
         Me.TopMost = True

@@ -11,6 +11,16 @@ Public Class SerializableDictionary(Of TKey, TValue)
     Inherits Dictionary(Of TKey, TValue)
     Implements IXmlSerializable
 
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Keys are compared with comparer, e.g. StringComparer.InvariantCultureIgnoreCase.
+    ''' </summary>
+    Public Sub New(ByVal comparer As IEqualityComparer(Of TKey))
+        MyBase.New(comparer)
+    End Sub
+
     Public Function GetSchema() As System.Xml.Schema.XmlSchema _
  Implements System.Xml.Serialization.IXmlSerializable.GetSchema
         Return Nothing
