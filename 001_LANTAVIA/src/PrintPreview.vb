@@ -214,6 +214,11 @@ Public Class PrintPreview
 
     End Function
 
+    'Shows Preview, for hosts that call it by this name
+    Public Sub PrintPreview()
+        ShowPreview()
+    End Sub
+
     'Prints Current Page
     Public Function PrintCurrentPage() As Boolean
 
@@ -238,6 +243,9 @@ Public Class PrintPreview
         ' host's handlers must read PrintRange, FromPage and ToPage.
         Printer.PrinterSettings.FromPage = CurrentPreviewPage
         Printer.PrinterSettings.ToPage = CurrentPreviewPage
+        ' The preview control leaves its own controller on the document (Mono keeps it for good),
+        ' so it is set back here or the pages would render into the preview again.
+        Printer.PrintController = New StandardPrintController()
         Printer.Print()
         Return True
 
@@ -263,6 +271,7 @@ Public Class PrintPreview
 
         'Delegate have been set
         Printer.PrinterSettings.PrintRange = PrintRange.AllPages
+        Printer.PrintController = New StandardPrintController()
         Printer.Print()
         Return True
 

@@ -158,8 +158,10 @@ Public Class Print277
                     End If
                     intPos = intPos + objSizeF.Height + 2
 
-                    e.Graphics.DrawLine(Pens.Black, e.MarginBounds.X, intPos, _
-                        e.MarginBounds.Width + e.MarginBounds.X, intPos)
+                    If m_intPageToPrint < 0 OrElse m_intPageToPrint = m_intTotalPages Then
+                        e.Graphics.DrawLine(Pens.Black, e.MarginBounds.X, intPos, _
+                            e.MarginBounds.Width + e.MarginBounds.X, intPos)
+                    End If
                     intPos = intPos + 4
                 End If
 
@@ -437,7 +439,7 @@ Public Class Print277
     End Function
     ''' <summary>
     ''' Builds the three glossary dictionaries from the codes found in every transaction: the
-    ''' receiver, each billing provider, each claim status with its Misc value, and each service
+    ''' receiver, each billing provider, each claim status with its STC03 code, and each service
     ''' line. The dictionaries are created anew on each call, so they reflect only the current
     ''' m_ca277.
     ''' </summary>
@@ -477,13 +479,13 @@ Public Class Print277
                             strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ClaimStatus(intCT)
                             PopulateCodeLists(strCurCode, dcCat, dcCode, dcEnt)
 
-                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).Misc(intCT)
+                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).StatusCode(intCT)
                             PopulateCodeLists(strCurCode, dcCat, dcCode, dcEnt)
                         Next
 
                         ' Service line details
                         For intSV = 0 To m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo.Count - 1
-                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).Misc(intSV)
+                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(intSV)
                             PopulateCodeLists(strCurCode, dcCat, dcCode, dcEnt)
 
                             strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).StatusCode
@@ -578,7 +580,7 @@ Public Class Print277
                 End If
                 ' Fixed columns for the monospaced font are: date 12, "name(ID)" 48, patient
                 ' control number 22 and status 12. Next comes "$ " with the amount right-aligned
-                ' in 8 characters plus two spaces, then the Misc value. For example, 125.5 prints
+                ' in 8 characters plus two spaces, then the STC03 code. For example, 125.5 prints
                 ' as "$   125.50". The widths match PrintPatientHeader.
                 sb.AppendLine(String.Format("{0}{1}{2}{3}{4}{5}", _
                                             patDetail.ClaimDetail(intCL).DateOfService.ToString("MM/dd/yyyy").PadRight(12), _
@@ -586,7 +588,7 @@ Public Class Print277
                                             patDetail.ClaimDetail(intCL).PatientControlNumber.PadRight(22), _
                                             patDetail.ClaimDetail(intCL).ClaimStatus(intCT).PadRight(12), _
                                             String.Concat("$ ", Format(patDetail.ClaimDetail(intCL).StatusAmount(intCT), "0.00").PadLeft(8), "  "), _
-                                            patDetail.ClaimDetail(intCL).Misc(intCT)))
+                                            patDetail.ClaimDetail(intCL).StatusCode(intCT)))
                 ' Points one past the last written status row, which is where the next page
                 ' resumes.
                 intStatusEndIndex = intCT + 1
@@ -620,14 +622,14 @@ Public Class Print277
                     sb.Append("      ")
                 End If
                 sb.Append(patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Procedure.PadRight(12))
-                strValue = patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(0).PadRight(12)
-                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(1) <> "" Then
-                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(1).PadRight(12))
+                strValue = patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(0).PadRight(12)
+                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(1) <> "" Then
+                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(1).PadRight(12))
                 End If
-                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(2) <> "" Then
-                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(2).PadRight(12))
+                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(2) <> "" Then
+                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(2).PadRight(12))
                 End If
-                ' Each Misc code is padded to 12 and joined by one space, then right-aligned in
+                ' Each status code is padded to 12 and joined by one space, then right-aligned in
                 ' 38. Three codes fill it exactly (12 + 1 + 12 + 1 + 12 = 38), and one or two
                 ' leave leading blanks.
                 sb.Append(strValue.PadLeft(38))
@@ -676,7 +678,7 @@ Public Class Print277
                                             patDetail.ClaimDetail(intCL).PatientControlNumber.PadRight(22), _
                                             patDetail.ClaimDetail(intCL).ClaimStatus(intCT).PadRight(12), _
                                             String.Concat("$ ", Format(patDetail.ClaimDetail(intCL).StatusAmount(intCT), "0.00").PadLeft(8), "  "), _
-                                            patDetail.ClaimDetail(intCL).Misc(intCT)))
+                                            patDetail.ClaimDetail(intCL).StatusCode(intCT)))
             Next
 
             ' Service Information
@@ -695,12 +697,12 @@ Public Class Print277
                     sb.Append("      ")
                 End If
                 sb.Append(patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Procedure.PadRight(12))
-                strValue = patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(0).PadRight(12)
-                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(1) <> "" Then
-                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(1).PadRight(12))
+                strValue = patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(0).PadRight(12)
+                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(1) <> "" Then
+                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(1).PadRight(12))
                 End If
-                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(2) <> "" Then
-                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Misc(2).PadRight(12))
+                If patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(2) <> "" Then
+                    strValue = String.Concat(strValue, " ", patDetail.ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(2).PadRight(12))
                 End If
                 sb.Append(strValue.PadLeft(38))
                 sb.Append(String.Concat("$ ", Format(patDetail.ClaimDetail(intCL).ServiceInfo(intSV).Amount, "0.00").PadLeft(8), "  "))
@@ -876,8 +878,10 @@ Public Class Print277
                     e.MarginBounds.X, intPos)
             End If
             intPos = intPos + objSizeF.Height + 2
-            e.Graphics.DrawLine(Pens.Black, e.MarginBounds.X, intPos, _
-                e.MarginBounds.Width + e.MarginBounds.X, intPos)
+            If m_intPageToPrint < 0 OrElse m_intPageToPrint = m_intTotalPages Then
+                e.Graphics.DrawLine(Pens.Black, e.MarginBounds.X, intPos, _
+                    e.MarginBounds.Width + e.MarginBounds.X, intPos)
+            End If
             intPos = intPos + 4
             For Each curItem As KeyValuePair(Of String, String) In dcCat
                 strData = curItem.Key.PadRight(27) & FormatFixedText(curItem.Value, 100, 27)

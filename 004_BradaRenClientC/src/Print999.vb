@@ -332,7 +332,7 @@ Public Class Print999
         For intId = 0 To intQty
             ' Empty error entries are skipped, so a response can show fewer codes than
             ' ErrorCount.
-            If m_x12_999(m_intCurrentST).Responses(m_intCurrentResponse).Item(intId) <> "" Then
+            If m_x12_999(m_intCurrentST).Responses(m_intCurrentResponse).ErrorCode(intId) <> "" Then
                 sb.AppendLine(String.Format("{0} {1}", "            Transaction Set Error Code:".PadRight(60), FormatFixedText(m_x12_999(m_intCurrentST).Responses(m_intCurrentResponse).ErrorCodeText(intId), 120, 32)))
             End If
         Next
@@ -370,7 +370,7 @@ Public Class Print999
         End If
         intQty = e999.SituationalSegmentCount - 1
         For intId = 0 To intQty
-            sb.AppendLine(String.Format("{0} {1}", "                                           Segment:".PadRight(60), e999.Item(intId)))
+            sb.AppendLine(String.Format("{0} {1}", "                                           Segment:".PadRight(60), e999.SituationalSegmentCode(intId)))
             sb.AppendLine(String.Format("{0} {1}", "               Segment Position in Transaction Set: Line #".PadRight(60), e999.SituationalSegmentPosition(intId).ToString.PadLeft(4)))
             If e999.SituationalSegmentLoop(intId) <> "" Then
                 sb.AppendLine(String.Format("{0} {1}", "                  Loop Containing Segment:".PadRight(60), e999.SituationalSegmentLoop(intId)))
@@ -378,7 +378,7 @@ Public Class Print999
             If e999.SituationalSegmentElementPosition(intId) > 0 Then
                 ' Element reference as segment, two-digit position, optional ":composite" and
                 ' "-repeat", e.g. "NM1 03:2-1". Zero parts are omitted.
-                sb.AppendLine(String.Format("{0} {1} {2}{3}{4}", "               Data Element Position In Segment:".PadRight(60), e999.Item(intId), Format(e999.SituationalSegmentElementPosition(intId), "00"), IIf(e999.SituationalSegmentElementCompositePosition(intId) > 0, ":" & e999.SituationalSegmentElementCompositePosition(intId), ""), IIf(e999.SituationalSegmentElementRepeatingPosition(intId) > 0, "-" & e999.SituationalSegmentElementRepeatingPosition(intId), "")))
+                sb.AppendLine(String.Format("{0} {1} {2}{3}{4}", "               Data Element Position In Segment:".PadRight(60), e999.SituationalSegmentCode(intId), Format(e999.SituationalSegmentElementPosition(intId), "00"), IIf(e999.SituationalSegmentElementCompositePosition(intId) > 0, ":" & e999.SituationalSegmentElementCompositePosition(intId), ""), IIf(e999.SituationalSegmentElementRepeatingPosition(intId) > 0, "-" & e999.SituationalSegmentElementRepeatingPosition(intId), "")))
             End If
         Next
 
@@ -402,13 +402,13 @@ Public Class Print999
                 sb.AppendLine("           Additional Element Related Segments:")
             End If
             For x As Integer = 0 To e999.DataElementNotes(intId).SituationalSegmentCount - 1
-                sb.AppendLine(String.Format("{0} {1}", "                                                Segment:".PadRight(60), e999.DataElementNotes(intId).Item(x)))
+                sb.AppendLine(String.Format("{0} {1}", "                                                Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentCode(x)))
                 sb.AppendLine(String.Format("{0} {1}", "                    Segment Position in Transaction Set: Line #".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentPosition(x).ToString.PadLeft(4)))
                 If e999.DataElementNotes(intId).SituationalSegmentLoop(x) <> "" Then
                     sb.AppendLine(String.Format("{0} {1}", "                       Loop Containing Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentLoop(x)))
                 End If
                 If e999.DataElementNotes(intId).SituationalSegmentElementPosition(x) > 0 Then
-                    sb.AppendLine(String.Format("{0} {1}{2}{3}{4}{5}", "                    Data Element Position In Segment:".PadRight(60), e999.DataElementNotes(intId).Item(x), Format(e999.DataElementNotes(intId).SituationalSegmentElementPosition(x), "00"), IIf(e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x) > 0, ":", ""), e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x), IIf(e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x) > 0, "-", ""), e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x)))
+                    sb.AppendLine(String.Format("{0} {1}{2}{3}{4}{5}", "                    Data Element Position In Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentCode(x), Format(e999.DataElementNotes(intId).SituationalSegmentElementPosition(x), "00"), IIf(e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x) > 0, ":", ""), e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x), IIf(e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x) > 0, "-", ""), e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x)))
                 End If
             Next
         Next

@@ -43,7 +43,7 @@ Public MustInherit Class PrintBase
 
         End If
 
-        ' -1 means print every page. Any other value is the zero-based index of the only page to
+        ' -1 means print every page. Any other value is the 1-based number of the only page to
         ' draw.
         m_intPageToPrint = -1
 
@@ -55,8 +55,8 @@ Public MustInherit Class PrintBase
     End Sub
 
     ''' <summary>
-    ''' Zero-based, so 0 selects the first page. It is compared with the number of pages already
-    ''' laid out, not with a one-based page number.
+    ''' 1-based, as the viewer's CurrentPreviewPage, so 1 selects the first page. It is compared
+    ''' with the number of pages laid out so far, this one included.
     ''' </summary>
     Public WriteOnly Property PageToPrint() As Integer
         Set(ByVal value As Integer)
@@ -75,8 +75,8 @@ Public MustInherit Class PrintBase
 
     Protected Sub PrintFooter(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        ' m_intTotalPages is the zero-based index of the current page only until the subclass
-        ' advances the count, so the footer matches only when drawn before that.
+        ' The subclass advances m_intTotalPages before drawing the footer, so it is then the
+        ' current page's number.
         If m_intPageToPrint = -1 OrElse m_intPageToPrint = m_intTotalPages Then
             Dim strFooter As String
             Dim fntFooter As New System.Drawing.Font("COURIER NEW", 7, FontStyle.Bold)

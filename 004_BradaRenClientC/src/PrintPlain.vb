@@ -154,14 +154,14 @@ Public Class PrintPlain
 
 
         ' Pages other than the selected one are laid out but not drawn, so the position and the
-        ' count still advance.
-        If m_intPageToPrint = -1 Or m_intPageToPrint = m_intTotalPages Then
+        ' count still advance. The selected page is 1-based, as the viewer counts.
+        If m_intPageToPrint = -1 Or m_intPageToPrint = m_intTotalPages + 1 Then
             e.Graphics.DrawString(strPageToRender.ToString, fntMeasure, Brushes.Black, e.MarginBounds)
         End If
 
-        ' The count is advanced after the check, so during the check it is the current page's
-        ' index. This raises the event declared in this class; handlers attached to the PrintBase
-        ' event are not called.
+        ' The count is advanced after the check, so during the check it is the number of pages
+        ' before this one. This raises the event declared in this class; handlers attached to the
+        ' PrintBase event are not called.
         m_intTotalPages += 1
 
         'UI
@@ -173,9 +173,9 @@ Public Class PrintPlain
                 Exit Sub
             Else
                 ' Single-page mode lays out the following pages recursively on the same sheet
-                ' until the selected one is drawn. Example: page 2 recurses through indexes 0 and
-                ' 1 undrawn, draws 2, then stops. An index past the end draws nothing.
-                If m_intTotalPages <= m_intPageToPrint Then
+                ' until the selected one is drawn. Example: page 2 lays out page 1 undrawn, draws
+                ' 2, then stops. A page past the end draws nothing.
+                If m_intTotalPages < m_intPageToPrint Then
                     e.HasMorePages = False
                     OnPrintPage(sender, e)
                 End If
