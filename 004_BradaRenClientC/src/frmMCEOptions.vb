@@ -3,7 +3,7 @@ Public Class frmMCEOptions
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         ' The dictionary stays Nothing until the first pair is added, so create it here.
         If ALMEDOR.Settings.MCESubmitters Is Nothing Then
-            ALMEDOR.Settings.MCESubmitters = New SerializableDictionary(Of String, Settings.MCESubmitter)
+            ALMEDOR.Settings.MCESubmitters = New SerializableDictionary(Of String, AccountSettings.MCESubmitter)
         End If
 
         Try
@@ -43,7 +43,7 @@ Public Class frmMCEOptions
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso lstSubmitterSwitch.SelectedItem IsNot Nothing AndAlso lstSubmitterSwitch.SelectedItem.GetType Is GetType(KeyValuePair(Of String, AccountSettings.MCESubmitter)) Then
             If MessageBox.Show("This submitter will no longer be switched when you send claims. Are you sure you want to delete the option '" & CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, AccountSettings.MCESubmitter)).Value.ToString & "'?",
                                "Remove " + lstSubmitterSwitch.SelectedItem.ToString + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
-                ALMEDOR.Settings.MCESubmitters.Remove(CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, Settings.MCESubmitter)).Key)
+                ALMEDOR.Settings.MCESubmitters.Remove(CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, AccountSettings.MCESubmitter)).Key)
                 Me.lstSubmitterSwitch.SuspendLayout()
                 Me.lstSubmitterSwitch.DataSource = Nothing
                 ' Stay unbound once the last pair is removed.

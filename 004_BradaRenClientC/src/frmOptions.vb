@@ -43,8 +43,10 @@ Public Class frmOptions
     Private Sub btnShowRecoverAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowRecoverAccount.Click
         Using osw As New frmSetupWizard
             ' The wizard's result becomes this form's DialogResult, and any value other than None
-            ' closes this dialog.
+            ' closes this dialog. On Yes its account becomes the current one, which ManageAccount
+            ' checks next.
             DialogResult = osw.ShowDialog()
+            If DialogResult = Windows.Forms.DialogResult.Yes Then ALMEDOR.Settings = osw.Settings
         End Using
 
     End Sub
