@@ -142,7 +142,7 @@ Public Class DownloadFile
         Select Case e.Result
 
             ' These codes will not change on a retry, so they end the download with an error.
-            Case FileTransfer.GetFileInfoReturnCode.FileIDNotFound, FileTransfer.GetFileInfoReturnCode.FileTooBigForTransfer, FileTransfer.GetFileInfoReturnCode.InvalidKey, FileTransfer.GetFileInfoReturnCode.SystemError
+            Case FileTransfer.GetFileInfoReturnCode.Failed_File_Does_Not_Exist, FileTransfer.GetFileInfoReturnCode.Failed_No_File_In_Queue, FileTransfer.GetFileInfoReturnCode.Failed_Expired, FileTransfer.GetFileInfoReturnCode.Failed_Unknown_See_Exception
                 Log(e.Result.ToString, e.strException)
                 If e.strException Is Nothing OrElse e.strException.Length = 0 Then
                     RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, String.Format("Failed to get File Info: {0}", e.Result.ToString)))
@@ -152,12 +152,12 @@ Public Class DownloadFile
 
             ' These codes may be temporary, so they restart the whole file and count against
             ' the file attempt limit.
-            Case FileTransfer.GetFileInfoReturnCode.DBTemporarilyDown, FileTransfer.GetFileInfoReturnCode.DBError, FileTransfer.GetFileInfoReturnCode.FSTemporarilyDown, FileTransfer.GetFileInfoReturnCode.FSError
+            Case FileTransfer.GetFileInfoReturnCode.Failed_Reading_File, FileTransfer.GetFileInfoReturnCode.Failed_Setting_File_Info, FileTransfer.GetFileInfoReturnCode.Failed_Session, FileTransfer.GetFileInfoReturnCode.Failed_Hash
 
                 Log(e.Result.ToString, e.strException)
                 CheckAttemptsAndRestartFile()
 
-            Case FileTransfer.GetFileInfoReturnCode.Complete
+            Case FileTransfer.GetFileInfoReturnCode.Success
                 m_FileInfo.BlockCount = e.intBlockCount
                 m_FileInfo.BlockSize = e.intBlockSize
                 m_FileInfo.FileSize = e.lngFileSize
@@ -239,9 +239,9 @@ Public Class DownloadFile
 
             'Check the result code
             Select Case e.Result
-                Case FileTransfer.GetBlockReturnCode.FileIDNotFound, _
-                        FileTransfer.GetBlockReturnCode.InvalidKey, _
-                        FileTransfer.GetBlockReturnCode.SystemError
+                Case FileTransfer.GetBlockReturnCode.Failed_File_Is_Null, FileTransfer.GetBlockReturnCode.Failed_No_File_In_Queue, FileTransfer.GetBlockReturnCode.Failed_Invalid_File_Info, _
+                        FileTransfer.GetBlockReturnCode.Failed_Encryption, _
+                        FileTransfer.GetBlockReturnCode.Failed_Unknown_See_Exception
                     'No Need to try again. Raise error.
                     Log(e.Result.ToString, e.strException)
                     If e.strException Is Nothing OrElse e.strException.Length = 0 Then
@@ -250,17 +250,15 @@ Public Class DownloadFile
                         RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, String.Format("Failed to get Block: {1}{0}{0}{2}", vbCrLf, e.Result.ToString, e.strException)))
                     End If
 
-                Case FileTransfer.GetBlockReturnCode.BlockNotFound, _
-                     FileTransfer.GetBlockReturnCode.DBTemporarilyDown, _
-                     FileTransfer.GetBlockReturnCode.DBError, _
-                     FileTransfer.GetBlockReturnCode.FSTemporarilyDown, _
-                     FileTransfer.GetBlockReturnCode.FSError
+                Case FileTransfer.GetBlockReturnCode.Failed_Reading_Block, _
+                     FileTransfer.GetBlockReturnCode.Failed_File_Lock, _
+                     FileTransfer.GetBlockReturnCode.Failed_Hash
                     'An error occured so try again
 
                     Log(e.Result.ToString, e.strException)
                     CheckAttemptsAndRestartBlock(e.intBlock)
 
-                Case FileTransfer.GetBlockReturnCode.Complete
+                Case FileTransfer.GetBlockReturnCode.Success
 
                     'Decrypt the data
                     bytReadData = e.byt

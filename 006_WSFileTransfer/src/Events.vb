@@ -27,6 +27,13 @@ Public Class ErrorEventArgs
     Public Property [Error] As Exception
     Public Property Message As String
 
+    ''' <summary>
+    ''' The exception the transfer ended with, under the name System.IO.ErrorEventArgs gives it.
+    ''' </summary>
+    Public Function GetException() As Exception
+        Return [Error]
+    End Function
+
     Public Sub New(ByVal g As Guid, ByVal stm As Stream, ByVal ex As Exception)
         MyBase.New(g, stm)
 
