@@ -246,9 +246,9 @@ Public Class Storage : Implements IDisposable
   Public Function FileExists(ByVal strPath As String) As Boolean
     Try
       strPath = FixPath(strPath, False)
-      ' The path itself serves as the search pattern, and the match ignores case. Errors report
-      ' False.
-      Dim astrFiles() As String = m_IStorageFile.GetFileNames(StorePath(strPath))
+      ' The folder is listed and the match ignores case, also where the file system does not.
+      ' Errors report False.
+      Dim astrFiles() As String = m_IStorageFile.GetFileNames(StorePath(GetDirectoryName(strPath) & "*"))
       For Each strFile As String In astrFiles
         If strFile.ToLower = GetFileName(strPath).ToLower Then Return True
       Next
