@@ -11,6 +11,14 @@ Public Class GlobalSettings
     Public Shared Property DebugFlag As Boolean
 
     ''' <summary>
+    ''' The callers read DebugFlag through the type, or through ALMEDOR.GlobalSettings, whose getter
+    ''' VB does not run for a Shared member, so the file is read at the type's first use.
+    ''' </summary>
+    Shared Sub New()
+        Call New GlobalSettings().Load()
+    End Sub
+
+    ''' <summary>
     ''' A missing file leaves every option off.
     ''' </summary>
     Public Sub Load()
