@@ -185,7 +185,9 @@ Public Class DownloadFile
         ' holds the same number. Example: after two file restarts both are 2, so a late reply
         ' tagged 1 is dropped.
         Dim ts As TransferState = New TransferState(intBlock, m_FileInfo.FailedAttempts)
-        m_lstTransferStates.Add(ts)
+        SyncLock m_lstTransferStates
+            m_lstTransferStates.Add(ts)
+        End SyncLock
         m_webTransferService.GetBlockAsync(intBlock, Nothing, 0, Nothing, Nothing, ts)
     End Sub
 

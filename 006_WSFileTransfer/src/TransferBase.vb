@@ -185,7 +185,13 @@ Public MustInherit Class TransferBase
     End Sub
 
     Protected Sub CancelSessions()
-        For Each trnTransferState As TransferState In m_lstTransferStates
+        ' A copy taken under the list's lock: completions on other threads remove their states
+        ' from the list while the pending calls are cancelled.
+        Dim aTransferStates() As TransferState
+        SyncLock m_lstTransferStates
+            aTransferStates = m_lstTransferStates.ToArray()
+        End SyncLock
+        For Each trnTransferState As TransferState In aTransferStates
             Me.CancelSession(trnTransferState)
         Next
     End Sub

@@ -16,7 +16,7 @@
 '   <data>/<account>/downloaded/   reports taken off the queue by ConfirmDownload
 Imports System.Net
 
-Module Program
+Public Module Program
 
     Sub Main(ByVal args() As String)
         If args.Length < 1 Then
@@ -42,8 +42,9 @@ Module Program
                     Try
                         Dim ctx As HttpListenerContext = lsn.GetContext()
                         Threading.ThreadPool.QueueUserWorkItem(Sub() dsp.Answer(ctx))
-                    Catch ex As Exception
-                        If lsn.IsListening Then Console.Error.WriteLine(ex.Message)
+                    Catch ex As Exception When TypeOf ex Is ObjectDisposedException OrElse TypeOf ex Is HttpListenerException
+                        ' The listener was stopped.
+                        Exit Do
                     End Try
                 Loop
             End Sub)
