@@ -28,6 +28,7 @@ Public Class frmSetupWizard
         Settings.AccountSerial = New EncryptedString(strSerial, False)
         Settings.ClaimsPath = txtClaimsPath.Text.Trim.TrimEnd("\"c) & "\"
         Settings.ReportsPath = txtReportsPath.Text.Trim.TrimEnd("\"c) & "\"
+        Settings.MaintenanceSettings = New AccountSettings.Maintenance()
         DialogResult = DialogResult.Yes
     End Sub
 
