@@ -446,6 +446,17 @@ Public Class PrintPreview
 
     End Sub
 
+    'Prepares each printed page before the host's delegate draws it
+    Private Sub Printer_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles Printer.PrintPage
+        ' Mono's print graphics place text in points whatever the page unit, while lines follow
+        ' it. Points scaled to hundredths of an inch are the Display unit, so both land where the
+        ' host measured them. This handler is attached before the host's, so it runs first.
+        If m_intPrintAction = PrintAction.PrintToPrinter Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
+    End Sub
+
     'Jump to page
     Private Sub tslPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tslPage.Click
 

@@ -41,12 +41,25 @@ Public MustInherit Class PrintBase
             PD.DefaultPageSettings.Margins.Left = 50
             PD.DefaultPageSettings.Margins.Right = 50
 
+            ' Attached before the subclass's handlers, so it runs first on every page.
+            AddHandler PD.PrintPage, AddressOf OnPreparePage
+
         End If
 
         ' -1 means print every page. Any other value is the 1-based number of the only page to
         ' draw.
         m_intPageToPrint = -1
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's print graphics place text in points whatever the page unit, while lines follow it.
+    ''' Points scaled to hundredths of an inch are the Display unit, so both land where the
+    ''' subclass measured them.
+    ''' </summary>
+    Private Sub OnPreparePage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
     End Sub
 
     Protected Overridable Sub ResetPrint()
