@@ -48,6 +48,7 @@ Public Class InstallerMain
                     Dim Installer As New Installer(Nothing)
                     Installer.Uninstall()
                     MessageBox.Show("Uninstallation Complete", "Complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Log.WriteLog(Util.APPPath & "InstallLog.txt")
                 End If
 
             End If

@@ -88,7 +88,7 @@ Public Class Settings
 	''' Only the name is set before Load. Load then replaces every public property, the name
 	''' included, with the stored values.
 	''' </summary>
-	Public Sub New(accAccount As AccountConfiguration.Account)
+	Public Sub New(accAccount As Account)
 		AccountName = New EncryptedString(accAccount.Name, False)
 		MaintenanceSettings = New Maintenance
 		Load()
@@ -143,6 +143,7 @@ Public Class Settings
 
 			If Not ism.FileExists("\MedXpress.Client\" & AccountName.Decrypted & "\Settings.xml") Then
 				LoadDefaultSettings()
+				Return
 			End If
 
 			Using fs As IsolatedStorageFileStream = ism.GetStream("\MedXpress.Client\" & AccountName.Decrypted & "\Settings.xml", FileMode.Open, FileAccess.Read)

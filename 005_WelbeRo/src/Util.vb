@@ -293,7 +293,7 @@ Public Class Util
 			Next
 
 			' Copy the running installer into the unpack folder
-			IO.File.Copy(Replace(Process.GetCurrentProcess.MainModule.FileName, ".vshost.", "."), strDestDir & "MXInstaller.exe", True)
+			IO.File.Copy(Replace([Assembly].GetExecutingAssembly().Location, ".vshost.", "."), strDestDir & "MXInstaller.exe", True)
 			frmProgress.SetProgress(1, 1)
 			Threading.Thread.Sleep(500)
 			frmProgress.Close()
