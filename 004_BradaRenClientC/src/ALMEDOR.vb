@@ -14,8 +14,17 @@ Public Class ALMEDOR
 
     Friend Shared APP_PATH As String = AppDomain.CurrentDomain.BaseDirectory()
 
-    Friend Shared g_blnUseProxy As Boolean
-    Friend Shared g_blnProxyLoaded As Boolean
+    ' The proxy saved in the account's connection settings; loaded once LoadProxy has made it.
+    Friend Shared ReadOnly Property g_blnUseProxy As Boolean
+        Get
+            Return Settings IsNot Nothing AndAlso Settings.ProxyEnabled
+        End Get
+    End Property
+    Friend Shared ReadOnly Property g_blnProxyLoaded As Boolean
+        Get
+            Return g_pr IsNot Nothing
+        End Get
+    End Property
     Friend Shared g_pr As WebProxy
 
     Friend Shared g_lstCarriers As New List(Of CarrierItem)

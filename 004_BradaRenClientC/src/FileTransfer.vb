@@ -112,7 +112,7 @@ Public Class FileTransfer
             upstrm = New FileStream(strFile, FileMode.Open, FileAccess.Read)
 
             ' Create the upload object
-            m_WSFileUL = New UploadFile(m_GUID, upstrm, m_strUser & m_strSerial, prox)
+            m_WSFileUL = New UploadFile(m_GUID, upstrm, m_strUser & m_strSerial, prox, ALMEDOR.GlobalSettings.DebugFlag)
             ' The upload object takes the file stream and closes it, so this method never closes
             ' upstrm itself.
             m_WSFileUL.IsStreamOwner = True
@@ -236,7 +236,7 @@ Public Class FileTransfer
             m_msData = New MemoryStream
 
             ' Create the transfer object
-            m_WSFileDL = New DownloadFile(m_GUID, m_msData, m_strUser & m_strSerial, prox)
+            m_WSFileDL = New DownloadFile(m_GUID, m_msData, m_strUser & m_strSerial, prox, ALMEDOR.GlobalSettings.DebugFlag)
             ' The completion handler reads m_msData after the transfer finishes, so the transfer
             ' object must not close it.
             m_WSFileDL.IsStreamOwner = False

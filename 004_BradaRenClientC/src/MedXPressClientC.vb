@@ -661,9 +661,8 @@ Class MedXPressClientC
 
     Private Shared Function SendFile(ByVal strAccountName As String, ByVal strAccountSerial As String, ByVal strFile As String, intIndex As Integer, intCount As Integer, ByRef strResponse As String) As Results
         Dim fTransferFile As FileTransfer
-        ' A path with neither a drive ":\" nor a UNC "\\" is treated as relative to the claims
-        ' folder.
-        If InStr(1, strFile, ":\") <= 0 And InStr(1, strFile, "\\") <= 0 Then
+        ' A path that is not rooted is treated as relative to the claims folder.
+        If Not IO.Path.IsPathRooted(strFile) Then
             strFile = Settings.ClaimsPath & strFile
         End If
 

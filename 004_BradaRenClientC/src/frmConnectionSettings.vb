@@ -6,9 +6,9 @@ Public Class frmConnectionSettings
         ' are enabled only when the proxy is on.
         chkProxyEnabled.Checked = Settings.ProxyEnabled
         txtProxyAddress.Text = Settings.P0
-        txtProxyUserName.Text = Settings.P1
-        txtProxyPassword.Text = Settings.P2
-        txtProxyDomain.Text = Settings.P3
+        txtProxyUserName.Text = New EncryptedString(If(Settings.P1, ""), True).Decrypted
+        txtProxyPassword.Text = New EncryptedString(If(Settings.P2, ""), True).Decrypted
+        txtProxyDomain.Text = New EncryptedString(If(Settings.P3, ""), True).Decrypted
 
     End Sub
 

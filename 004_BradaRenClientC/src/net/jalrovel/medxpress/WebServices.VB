@@ -260,9 +260,9 @@ Public Class WebServiceUtility
                     Dim strProxy, strUsername, strPassword, strDomain As String
                     strProxy = Settings.P0
                     If strProxy.Trim = "" Then Return Nothing
-                    strUsername = Settings.P1
-                    strPassword = Settings.P2
-                    strDomain = Settings.P3
+                    strUsername = New EncryptedString(Settings.P1, True).Decrypted
+                    strPassword = New EncryptedString(Settings.P2, True).Decrypted
+                    strDomain = New EncryptedString(Settings.P3, True).Decrypted
                     Dim wrkCreds As System.Net.NetworkCredential
 
                     wrkCreds = New System.Net.NetworkCredential(strUsername, strPassword, strDomain)
