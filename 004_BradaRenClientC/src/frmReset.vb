@@ -1,11 +1,14 @@
 Public Class frmReset
     ''' <summary>
     ''' DataSource is cleared first because Items cannot be changed while a list is bound;
-    ''' Items.Clear then also drops any unbound entries.
+    ''' Items.Clear then also drops any unbound entries. A fresh BindingContext drops the
+    ''' position kept for a list rebound after a move, which Mono would select out of range.
     ''' </summary>
     Private Sub ClearBoxes()
         lstOld.DataSource = Nothing
         lstDownload.DataSource = Nothing
+        lstOld.BindingContext = New BindingContext()
+        lstDownload.BindingContext = New BindingContext()
         lstOld.Items.Clear()
         lstDownload.Items.Clear()
     End Sub
