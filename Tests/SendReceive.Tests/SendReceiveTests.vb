@@ -148,7 +148,7 @@ Public Class SendReceiveTests
         Assert.Equal("Invalid carrier", dicReasons("payer.837"))
         Assert.StartsWith("Submitter SUB999 is not setup", dicReasons("unknown.837"))
         Assert.StartsWith("Submitter SUB456 is inactive", dicReasons("inactive.837"))
-        Assert.NotEqual("", dicReasons("scrub.837"))
+        Assert.StartsWith("FILE ERROR: '~*' FOUND", dicReasons("scrub.837"))
         Assert.Equal("", dicReasons("good.837"))
         Assert.Equal({"good.837"}, MedXPressClientC.GetUploadFiles(False).Select(Function(x) x.Name))
 
