@@ -771,7 +771,7 @@ Public Class MX_FILE
             End If
 
             If strDataIn.Length > 0 Then
-                SegmentDelimiter = strDataIn.Substring(3, 1)
+                SegmentDelimiter = strDataIn.Substring(strDataIn.IndexOf("ISA") + 3, 1)
             Else
                 SegmentDelimiter = "*"
             End If
