@@ -381,6 +381,7 @@ Public Class frmMain
         m_blnSentInTray = False
         If Not g_blnRunSilent Then
             If Not CheckPasswords(Me) Then
+                SetButtonsEnabled(True)
                 Exit Sub
             End If
 
