@@ -6,7 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The stand-in server on port 80, where GlobalSettings.DebugFlag points the client's services,
-''' with two accounts, one carrier and one submitter; and folders for claims and reports.
+''' with two accounts, one carrier and one submitter; folders for claims and reports; and the
+''' client's stores under a temporary XDG_CONFIG_HOME.
 ''' </summary>
 Public Class StandInFixture
     Implements IDisposable
@@ -26,6 +27,7 @@ Public Class StandInFixture
         File.WriteAllText(Path.Combine(Folder, "data", "carriers.txt"), "1|Demo Carrier|7|true|PAYER01|1|Claims Desk|555-0100|Mon-Fri|http://carrier.example")
         Directory.CreateDirectory(Path.Combine(Folder, "claims"))
         Directory.CreateDirectory(Path.Combine(Folder, "reports"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Folder, "config"))
         GlobalSettings.DebugFlag = True
         m_lsnServer = StandIn.Program.Start(Path.Combine(Folder, "data"), 80)
     End Sub
@@ -36,8 +38,7 @@ Public Class StandInFixture
     End Sub
 End Class
 
-' C1-C3: first run, start-up checks and account choice against the stand-in. The tests rewrite the
-' client's account list in the user store, so run them with HOME set apart.
+' C1-C3: first run, start-up checks and account choice against the stand-in.
 Public Class StartupTests
     Implements IClassFixture(Of StandInFixture)
 
