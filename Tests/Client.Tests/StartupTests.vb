@@ -71,7 +71,7 @@ Public Class StartupTests
     Private Sub FillWizard(frm As frmSetupWizard, strCode As String)
         frm.Tag = "answered"
         frm.txtAuthorizationCode.Text = strCode
-        frm.txtPhoneNumber.Text = "555-123-4567"
+        frm.txtPhoneNumber.Text = "5551234567"
         frm.txtClaimsPath.Text = Path.Combine(m_fix.Folder, "claims")
         frm.txtReportsPath.Text = Path.Combine(m_fix.Folder, "reports")
         frm.btnFinish.PerformClick()
