@@ -63,7 +63,7 @@ Public Class TransactionSet999
                 Case "M"
                     strReturn = "Rejected, Message Authentication Code (MAC) Failed"
                 Case "P"
-                    strReturn = "Partially Accepted, At Least One Transaction Set Was Rejected"""
+                    strReturn = "Partially Accepted, At Least One Transaction Set Was Rejected"
                 Case "R"
                     strReturn = "Rejected"
                 Case Else

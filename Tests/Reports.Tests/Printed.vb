@@ -59,6 +59,7 @@ Friend Module Printed
 
     Public Sub SelectFile(frm As frmReports, strType As String)
         Dim lst As ListBox = Find(Of ListBox)(frm, "lstAvailableFiles")
+        WaitFor(Function() lst.Items.Count > 0 AndAlso lst.Items.Cast(Of Object).All(Function(o) TypeOf o Is MX_FILE))
         lst.SelectedItem = lst.Items.Cast(Of MX_FILE).First(Function(tx) tx.FileType = strType)
     End Sub
 
@@ -86,6 +87,20 @@ Friend Module Printed
         fnOpen()
         tmr.Dispose()
         If exFailed IsNot Nothing Then Throw New Exception("in the viewer", exFailed)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box captioned strCaption with its strButton button.
+    ''' </summary>
+    Public Sub Answer(strCaption As String, strButton As String)
+        Dim tmr As New Timer With {.Interval = 250}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = strCaption AndAlso f.Visible)
+                                 If frm Is Nothing Then Return
+                                 tmr.Dispose()
+                                 frm.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
+                             End Sub
+        tmr.Start()
     End Sub
 
     Public Sub ClickTool(pp As LANTAVIA.PrintPreview, strItem As String)

@@ -1,0 +1,77 @@
+Imports System.IO
+Imports BradaRen.ClientC
+Imports Xunit
+
+' The rules the reports rest on: the 999's codes and their texts, the 277's status columns and code
+' explanations, the 835's claim list, totals and glossary, and "Print Current Page".
+Public Class ReportRulesTests
+
+    <Fact>
+    Public Sub A999PrintsItsAcknowledgementAndErrorCodesWithTheirTexts()
+        ' Two sets: one partly accepted with a situational segment, one accepted.
+        Dim strData As String = File.ReadAllText(DataFile("ack.999")).Replace("AK9*R*1*1*0", "AK9*P*2*2*1").Replace("CTX*CLM01:PCN001~", "CTX*SITUATIONAL TRIGGER*CLM*12**5:3~").Replace("SE*9*0001~", "SE*9*0001~ST*999*0002~AK1*HC*1235~AK2*837*0002~IK5*A~AK9*A*1*1*1~SE*6*0002~")
+        Dim strPages() As String = PrintedPdfs(1, "ANSI-999", Sub() Call New Print999(New Acknowledgement999(strData), True).Document.Print())(0)
+        Dim strText As String = Flat(String.Join(vbLf, strPages))
+        Assert.Equal(2, strPages.Length)
+        Assert.Contains("Code (AK901): P (Partially Accepted, At Least One Transaction Set Was Rejected)", strText)
+        Assert.Contains("Transaction Set Error Code: One or More Segments in Error (5)", strText)
+        Assert.Contains("Error Code & Text: Segment Has Data Element Errors(8)", strText)
+        Assert.Contains("Segment: CLM", strText)
+        Assert.Contains("Data Element Position In Segment: CLM 05:3", strText)
+        Assert.Contains("Error Code & Text: Invalid Code Value(7)", strText)
+        Assert.Contains("Code (AK901): A (Accepted)", Flat(strPages(1)))
+    End Sub
+
+    <Fact>
+    Public Sub A277sStatusColumnsAndCodeExplanationsComeFromItsSTCsAndTheShippedCodeLists()
+        Dim ca As New ClaimAcknowledgement277(File.ReadAllText(DataFile("claimack.277")))
+        Dim claim As ClaimDetail277 = ca.TransactionSet(0).ServiceDetail(0).PatientDetail(1).ClaimDetail(0)
+        ' STATUS is STC01, AMT STC04 and A/R STC03, as the rows print them.
+        Assert.Equal({"A7:562:85", "75", "U"}, {claim.ClaimStatus(0), claim.StatusAmount(0).ToString, claim.StatusCode(0)})
+        Assert.Equal("ACCEPT", ca.TransactionSet(0).Header.InformationReceiver.Status(0))
+        Assert.Equal("Acknowledgement/Rejected for Invalid Information-The claim/encounter has invalid information as specified in the Status details and has been rejected.", ClaimAcknowledgement277.m_CodeSet507_StatusCategoryCode("A7"))
+        Assert.Equal("Entity's National Provider Identifier (NPI).", ClaimAcknowledgement277.m_CodeSet508_StatusCode("562"))
+        Assert.Equal("Billing Provider", ClaimAcknowledgement277.m_CodeSetXXX_EntityCode("85"))
+    End Sub
+
+    <Fact>
+    Public Sub An835ListsItsClaimsTotalsEachClaimOnceAndGlossesItsCodes()
+        ReportsFolder()
+        Remittance835.SetCodeSource(New CodeSource835)
+        Dim remit As New Remittance835(File.ReadAllText(DataFile("remit.835")))
+        Using lst As New ListBox
+            remit.LoadData(lst)
+            Assert.Equal({"DOE, JOHN - 01/10/2023", "ROE, JANE - 01/11/2023"}, lst.Items.Cast(Of Object).Select(Function(o) o.ToString))
+        End Using
+        Dim strSummary As String = Flat(remit.GetSummary())
+        Assert.Contains("TOTAL CLAIMS : 2", strSummary)
+        Assert.Contains("BILLED AMOUNT : 230.00", strSummary)
+        Assert.Contains("TOTAL REASON CODE ADJUSTMENT AMOUNT : 60.00", strSummary)
+        Assert.Contains("TOTAL ALLOWED AMOUNT : 170.00", strSummary)
+        Assert.Contains("TOTAL DEDUCTIBLE AMOUNT : 20.00", strSummary)
+        Assert.Contains("TOTAL CHECK/EFT AMOUNT : 150.00", strSummary)
+        ' The first claim's codes, each once, in code order; the second claim has no remark.
+        Assert.Equal("GLOSSARY:" & vbCrLf & vbCrLf &
+                     "45        Charge exceeds fee schedule/maximum allowable or contracted/legislated fee arrangement." & vbCrLf &
+                     "CO        Contractual Obligations" & vbCrLf &
+                     "N130      Consult plan benefit documents/guidelines for information about restrictions for this service." & vbCrLf, remit.GetGlossary(0))
+        Assert.DoesNotContain("N130", remit.GetGlossary(1))
+    End Sub
+
+    <Fact>
+    Public Sub PrintCurrentPageOfATextReportPrintsThatPageAlone()
+        Dim strText As String = String.Join(vbCrLf, {"RECEIPT REPORT"}.Concat(Enumerable.Range(1, 120).Select(Function(i) "LINE " & i.ToString("000"))))
+        Dim strLabel As String = ""
+        Dim strPages() As String = PrintedPdfs(1, "LINE", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.TXT, strText, Point.Empty)),
+                                                                     Sub(frm, pp)
+                                                                         ClickTool(pp, "tsbNext")
+                                                                         strLabel = Find(Of ToolStrip)(pp, "tsPrint").Items("tslPage").Text
+                                                                         Find(Of Button)(frm, "btnPrint").PerformClick()
+                                                                     End Sub))(0)
+        Assert.Equal("2/2", strLabel)
+        Assert.Single(strPages)
+        Assert.StartsWith("LINE 089", strPages(0))
+        Assert.EndsWith("LINE 120", strPages(0).TrimEnd())
+    End Sub
+
+End Class
