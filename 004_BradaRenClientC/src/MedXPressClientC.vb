@@ -2355,6 +2355,9 @@ Class MedXPressClientC
 
         LoadAccounts(strAcct)
 
+        ' The window is made before a silent transfer starts: under Mono a silent run that ends
+        ' while the display is still being opened aborts the process.
+        Dim frmWindow As New frmMain()
         If g_blnRunSilent Then
             Try
                 StartSilently()
@@ -2368,7 +2371,7 @@ Class MedXPressClientC
         End If
         ' The window also starts after a silent launch; the silent run ends the process from
         ' CleanUpTransfer once the transfer is done.
-        Application.Run(New frmMain())
+        Application.Run(frmWindow)
     End Sub
 
     Private Shared Sub StartSilently()
