@@ -8,11 +8,17 @@ dotnet build BradaRen.slnx -c Release -nologo -v q -clp:ErrorsOnly || { echo "0 
 bash stubs/printer.sh >/dev/null 2>&1 || true
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 rm -rf TestResults && mkdir -p TestResults
+# One X server for the whole run; it picks a free display itself and does not reset between tests.
+Xvfb -displayfd 3 -noreset -screen 0 1280x1024x24 3>TestResults/display 2>/dev/null &
+xvfb=$!
+for i in $(seq 100); do [ -s TestResults/display ] && break; sleep 0.1; done
+export DISPLAY=:$(cat TestResults/display)
 status=0
 for dll in Tests/*/bin/Release/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+  mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
 done
+kill $xvfb
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
 p = f = 0
