@@ -1615,7 +1615,7 @@ Class MedXPressClientC
                     ' For MCE software the mapped number is used for the carrier lookup. The
                     ' original number is put back at the end so callers still see what the
                     ' file contains.
-                    If Settings.SoftwareType = SoftwareTypes.MCE AndAlso Settings.MCESubmitters.ContainsKey(strSubmitter) Then
+                    If Settings.SoftwareType = SoftwareTypes.MCE AndAlso Settings.MCESubmitters IsNot Nothing AndAlso Settings.MCESubmitters.ContainsKey(strSubmitter) Then
                         strOrgSubmitter = strSubmitter
                         strSubmitter = Settings.MCESubmitters(strSubmitter).NGSNumber
                     End If

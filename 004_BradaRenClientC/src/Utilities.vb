@@ -90,6 +90,11 @@ Public Class AppUtil
             ' The count includes this process, so more than one means another copy with the
             ' same process name is running. Any exception reports no other copy.
             If Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then Return True
+            ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
+            ' process whose command line names this program's file is another copy too.
+            For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.ModuleName))
+                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Any(Function(s) s.EndsWith(".exe") AndAlso Path.GetFullPath(s) = Reflection.Assembly.GetEntryAssembly.Location) Then Return True
+            Next
         Catch ex As Exception
         End Try
         Return False
