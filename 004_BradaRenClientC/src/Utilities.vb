@@ -92,7 +92,7 @@ Public Class AppUtil
             If Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then Return True
             ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
             ' process whose command line names this program's file is another copy too.
-            For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.ModuleName))
+            For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.FileName))
                 If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Any(Function(s) s.EndsWith(".exe") AndAlso Path.GetFullPath(s) = Reflection.Assembly.GetEntryAssembly.Location) Then Return True
             Next
         Catch ex As Exception
