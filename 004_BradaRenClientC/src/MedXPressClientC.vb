@@ -768,9 +768,10 @@ Class MedXPressClientC
                 For i As Integer = 0 To strDLList.Length - 1
                     ' A file is deleted once its write time plus PurgeFileDownload days falls
                     ' before today's midnight. For example, with 30 days, a file written 31
-                    ' days ago is removed.
-                    If IO.File.GetLastWriteTime(strDLList(i)).AddDays(intPurge) < Now.Date Then
-                        FileUtil.DeleteFile(strDLList(i), False)
+                    ' days ago is removed. The listed names are store paths, so the file is
+                    ' read under the store's root folder.
+                    If IO.File.GetLastWriteTime(isStore.RootDirectory.Trim("\"c) & strDLList(i)).AddDays(intPurge) < Now.Date Then
+                        isStore.DeleteFile(strDLList(i))
                         blnDeleteFiles = True
                     End If
                 Next

@@ -93,7 +93,7 @@ Public Class AppUtil
             ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
             ' process whose command line names this program's file is another copy too.
             For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.FileName))
-                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Any(Function(s) s.EndsWith(".exe") AndAlso Path.GetFullPath(s) = Reflection.Assembly.GetEntryAssembly.Location) Then Return True
+                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Any(Function(s) s.EndsWith(".exe") AndAlso Path.GetFullPath(s) = Environment.GetCommandLineArgs()(0)) Then Return True
             Next
         Catch ex As Exception
         End Try

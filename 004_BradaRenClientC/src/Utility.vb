@@ -106,7 +106,7 @@ Public Class ClientVersion
             ElseIf cv2.Major = "UNKNOWN" Then
                 Return True
             Else
-                Return cv1.Major > cv2.Major
+                Return Val(cv1.Major) > Val(cv2.Major)
             End If
         End If
         If cv1.Minor <> cv2.Minor Then Return cv1.Minor > cv2.Minor
@@ -121,7 +121,7 @@ Public Class ClientVersion
             ElseIf cv2.Major = "UNKNOWN" Then
                 Return True
             Else
-                Return cv1.Major > cv2.Major
+                Return Val(cv1.Major) > Val(cv2.Major)
             End If
         End If
         If cv1.Minor <> cv2.Minor Then Return cv1.Minor > cv2.Minor
@@ -136,7 +136,7 @@ Public Class ClientVersion
             ElseIf cv2.Major = "UNKNOWN" Then
                 Return False
             Else
-                Return cv1.Major < cv2.Major
+                Return Val(cv1.Major) < Val(cv2.Major)
             End If
         End If
         If cv1.Minor <> cv2.Minor Then Return cv1.Minor < cv2.Minor
@@ -151,7 +151,7 @@ Public Class ClientVersion
             ElseIf cv2.Major = "UNKNOWN" Then
                 Return False
             Else
-                Return cv1.Major < cv2.Major
+                Return Val(cv1.Major) < Val(cv2.Major)
             End If
         End If
         If cv1.Minor <> cv2.Minor Then Return cv1.Minor < cv2.Minor

@@ -17,7 +17,7 @@ Public Class frmPasswords
             frmFLMsgBox.FLMsgBox("Invalid Password.  Your password can not contain any spaces.", "Invalid Password", "OK", True, False)
             Exit Sub
         End If
-        If AppUtil.StripChars(e.NewPassword, "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789") = "" Then
+        If AppUtil.StripChars(e.NewPassword, "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789") = e.NewPassword Then
             frmFLMsgBox.FLMsgBox("Invalid Password.  Your password must contain at least one special character. (i.e. !@#$%&*(^_-)=+][|, etc.)", "Invalid Password", "OK", True, False)
             Exit Sub
         End If
