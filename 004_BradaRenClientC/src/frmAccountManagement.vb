@@ -258,8 +258,8 @@ Public Class frmAccountManagement
             Dim accInfo As Account = lblCurr.Parent.Tag
             'Add account path
             strRoot &= accInfo.Path
-            'Open the folder in the file browser
-            Process.Start(strRoot.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            'Open explorer
+            Process.Start("explorer.exe", strRoot)
         End If
     End Sub
 
