@@ -258,8 +258,11 @@ Public Class frmAccountManagement
             Dim accInfo As Account = lblCurr.Parent.Tag
             'Add account path
             strRoot &= accInfo.Path
-            'Open explorer
-            Process.Start("explorer.exe", strRoot)
+            'Open explorer; where it cannot start (no explorer.exe under Mono) the dialog stays open
+            Try
+                Process.Start("explorer.exe", strRoot)
+            Catch ex As Exception
+            End Try
         End If
     End Sub
 
