@@ -91,9 +91,10 @@ Public Class AppUtil
             ' same process name is running. Any exception reports no other copy.
             If Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then Return True
             ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
-            ' process whose command line names this program's file is another copy too.
+            ' process that has this program's file loaded (maps), or names it in its command line
+            ' while it starts, is another copy too.
             For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.FileName))
-                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Any(Function(s) s.EndsWith(".exe") AndAlso Path.GetFullPath(s) = Environment.GetCommandLineArgs()(0)) Then Return True
+                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso (File.ReadAllText("/proc/" & prcOther.Id & "/maps").Contains(Environment.GetCommandLineArgs()(0)) OrElse File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Contains(Environment.GetCommandLineArgs()(0))) Then Return True
             Next
         Catch ex As Exception
         End Try
