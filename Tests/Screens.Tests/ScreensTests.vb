@@ -17,6 +17,13 @@ Public Class ScreensTests
     Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "screens-tests-" & Guid.NewGuid().ToString("N"))
     Private m_lsnServer As HttpListener
 
+    ''' <summary>
+    ''' The client's stores go under a folder of the tests' own, not the user's.
+    ''' </summary>
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "screens-tests-config"))
+    End Sub
+
     Public Sub New()
         Directory.CreateDirectory(m_strDir)
         ALMEDOR.CurrentAccount = New Account(ACCOUNT)
@@ -381,49 +388,43 @@ Public Class ScreensTests
     <Fact>
     Public Sub AccountsAreAddedThroughTheWizardRemovedAfterTheSerialAndTheDefaultIsUsed()
         StartServer()
-        ' The machine's own account list is put back at the end.
-        Dim cfgKept As New AccountConfiguration(True)
         Dim cfg As New AccountConfiguration() With {.Accounts = New List(Of Account) From {New Account(ACCOUNT)}}
         cfg.Save()
-        Try
-            Using frm As New frmAccountManagement(cfg)
-                frm.Show()
-                WhenShown(Of frmSetupWizard)(Sub(w)
-                                                 w.txtAuthorizationCode.Text = "AUTHACCOUNT02"
-                                                 w.txtPhoneNumber.Text = "(555) 010-0001"
-                                                 w.txtClaimsPath.Text = Folder("claims-02")
-                                                 w.txtReportsPath.Text = Folder("reports-02")
-                                                 w.btnFinish.PerformClick()
-                                             End Sub)
-                frm.btnAdd.PerformClick()
-                Assert.Equal({ACCOUNT, "SCREENSTESTACCOUNT02"}, cfg.Accounts.Select(Function(x) x.Name))
-                Assert.Equal(SERIAL, New AccountSettings("SCREENSTESTACCOUNT02").AccountSerial.Decrypted)
+        Using frm As New frmAccountManagement(cfg)
+            frm.Show()
+            WhenShown(Of frmSetupWizard)(Sub(w)
+                                             w.txtAuthorizationCode.Text = "AUTHACCOUNT02"
+                                             w.txtPhoneNumber.Text = "5550100001"
+                                             w.txtClaimsPath.Text = Folder("claims-02")
+                                             w.txtReportsPath.Text = Folder("reports-02")
+                                             w.btnFinish.PerformClick()
+                                         End Sub)
+            frm.btnAdd.PerformClick()
+            Assert.Equal({ACCOUNT, "SCREENSTESTACCOUNT02"}, cfg.Accounts.Select(Function(x) x.Name))
+            Assert.Equal(SERIAL, New AccountSettings("SCREENSTESTACCOUNT02").AccountSerial.Decrypted)
 
-                ' The second account's panel: its default box, then its remove button with the serial.
-                Dim pnlSecond As Control = frm.pnlParent.Controls.Cast(Of Control).First(Function(x) x.Tag Is cfg.Accounts(1))
-                DirectCast(pnlSecond.Controls("chkDefault"), CheckBox).Checked = True
-                Assert.Same(cfg.Accounts(1), cfg.GetDefaultAccount())
-                frm.Close()
-            End Using
-            ALMEDOR.CurrentAccount = Nothing
-            ALMEDOR.LoadAccounts(Nothing)
-            Assert.Equal("SCREENSTESTACCOUNT02", ALMEDOR.CurrentAccount.Name)
+            ' The second account's panel: its default box, then its remove button with the serial.
+            Dim pnlSecond As Control = frm.pnlParent.Controls.Cast(Of Control).First(Function(x) x.Tag Is cfg.Accounts(1))
+            DirectCast(pnlSecond.Controls("chkDefault"), CheckBox).Checked = True
+            Assert.Same(cfg.Accounts(1), cfg.GetDefaultAccount())
+            frm.Close()
+        End Using
+        ALMEDOR.CurrentAccount = Nothing
+        ALMEDOR.LoadAccounts(Nothing)
+        Assert.Equal("SCREENSTESTACCOUNT02", ALMEDOR.CurrentAccount.Name)
 
-            cfg = New AccountConfiguration(True)
-            Using frm As New frmAccountManagement(cfg)
-                frm.Show()
-                WhenShown(Of frmPassword)(Sub(p)
-                                              p.txtSerial.Text = SERIAL.ToLower()
-                                              p.btnOk.PerformClick()
-                                          End Sub)
-                frm.btnRemove.PerformClick()
-                Assert.True(frm.DirtyAccounts)
-                frm.Close()
-            End Using
-            Assert.Equal({"SCREENSTESTACCOUNT02"}, New AccountConfiguration(True).Accounts.Select(Function(x) x.Name))
-        Finally
-            cfgKept.Save()
-        End Try
+        cfg = New AccountConfiguration(True)
+        Using frm As New frmAccountManagement(cfg)
+            frm.Show()
+            WhenShown(Of frmPassword)(Sub(p)
+                                          p.txtSerial.Text = SERIAL.ToLower()
+                                          p.btnOk.PerformClick()
+                                      End Sub)
+            frm.btnRemove.PerformClick()
+            Assert.True(frm.DirtyAccounts)
+            frm.Close()
+        End Using
+        Assert.Equal({"SCREENSTESTACCOUNT02"}, New AccountConfiguration(True).Accounts.Select(Function(x) x.Name))
     End Sub
 
 #End Region
