@@ -91,10 +91,12 @@ Public Class AppUtil
             ' same process name is running. Any exception reports no other copy.
             If Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then Return True
             ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
-            ' process that has this program's file loaded (maps), or names it in its command line
-            ' while it starts, is another copy too.
+            ' process on this display that has this program's file loaded (maps), or names it in
+            ' its command line while it starts, is another copy too.
             For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.FileName))
-                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso (File.ReadAllText("/proc/" & prcOther.Id & "/maps").Contains(Environment.GetCommandLineArgs()(0)) OrElse File.ReadAllText("/proc/" & prcOther.Id & "/cmdline").Split(ChrW(0)).Contains(Environment.GetCommandLineArgs()(0))) Then Return True
+                Dim strProc As String = "/proc/" & prcOther.Id & "/"
+                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText(strProc & "environ").Split(ChrW(0)).Contains("DISPLAY=" & Environment.GetEnvironmentVariable("DISPLAY")) AndAlso
+                    (File.ReadAllText(strProc & "maps").Contains(Environment.GetCommandLineArgs()(0)) OrElse File.ReadAllText(strProc & "cmdline").Split(ChrW(0)).Contains(Environment.GetCommandLineArgs()(0))) Then Return True
             Next
         Catch ex As Exception
         End Try
