@@ -151,6 +151,11 @@ Public Class ScreensTests
         Assert.True(setSaved.PurgeArchive)
         Assert.Equal(7, setSaved.PurgeArchiveTime)
 
+        ' Reloading the options (after OK) makes the folders again.
+        Directory.Delete(strClaims)
+        MedXPressClientC.ReloadOptions()
+        Assert.True(Directory.Exists(strClaims))
+
         ' The claims list follows the saved folder and filter.
         File.WriteAllText(strClaims & "one.837", "ISA")
         File.WriteAllText(strClaims & "two.txt", "ISA")
