@@ -90,6 +90,14 @@ Public Class AppUtil
             ' The count includes this process, so more than one means another copy with the
             ' same process name is running. Any exception reports no other copy.
             If Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then Return True
+            ' Mono lists every other copy under the runtime's name (mono-sgen), so a runtime
+            ' process on this display that has this program's file loaded (maps), or names it in
+            ' its command line while it starts, is another copy too.
+            For Each prcOther As Process In Process.GetProcessesByName(Path.GetFileNameWithoutExtension(Process.GetCurrentProcess.MainModule.FileName))
+                Dim strProc As String = "/proc/" & prcOther.Id & "/"
+                If prcOther.Id <> Process.GetCurrentProcess.Id AndAlso File.ReadAllText(strProc & "environ").Split(ChrW(0)).Contains("DISPLAY=" & Environment.GetEnvironmentVariable("DISPLAY")) AndAlso
+                    (File.ReadAllText(strProc & "maps").Contains(Environment.GetCommandLineArgs()(0)) OrElse File.ReadAllText(strProc & "cmdline").Split(ChrW(0)).Contains(Environment.GetCommandLineArgs()(0))) Then Return True
+            Next
         Catch ex As Exception
         End Try
         Return False
