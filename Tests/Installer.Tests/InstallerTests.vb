@@ -16,13 +16,13 @@ Public Class InstallerTests
     ''' Installs an unpacked payload (bin\ beside the installer, as the unpack leaves it) into a
     ''' folder of the test's own.
     ''' </summary>
-    Private Shared Function Install() As String
+    Private Shared Function Install() As WelbeRo.Installer
         IO.Directory.CreateDirectory(Util.APPPath & "bin\sub")
         IO.File.WriteAllText(Util.APPPath & "bin\" & WelbeRo.Installer.CLIENT_EXE, "client")
         IO.File.WriteAllText(Util.APPPath & "bin\sub\part.txt", "part")
         Dim insInstaller As New WelbeRo.Installer(Nothing) With {.InstallPath = m_strRoot & "Client"}
         insInstaller.Install()
-        Return insInstaller.InstallPath
+        Return insInstaller
     End Function
 
     ''' <summary>
@@ -47,17 +47,19 @@ Public Class InstallerTests
 
     <Fact>
     Public Sub InstallCopiesThePayloadAndMakesTheShortcuts()
-        Dim strInstallPath As String = Install()
+        Dim insInstaller As WelbeRo.Installer = Install()
+        Dim strInstallPath As String = insInstaller.InstallPath
 
         Assert.Equal("client", IO.File.ReadAllText(strInstallPath & WelbeRo.Installer.CLIENT_EXE))
         Assert.Equal("part", IO.File.ReadAllText(strInstallPath & "sub\part.txt"))
         Assert.Contains((strInstallPath & WelbeRo.Installer.CLIENT_EXE).Replace("\", "/"), IO.File.ReadAllText(Util.GetPublicDesktop() & "BradaRen Client.lnk"))
         Assert.True(IO.File.Exists(Util.GetPublicStartMenu() & "BradaRen Client.lnk"))
+        insInstaller.Uninstall()
     End Sub
 
     <Fact>
     Public Sub UninstallRemovesTheRecordedInstall()
-        Dim strInstallPath As String = Install()
+        Dim strInstallPath As String = Install().InstallPath
 
         Dim insInstaller As New WelbeRo.Installer(Nothing)
         insInstaller.Uninstall()
