@@ -214,6 +214,11 @@ Public Class PrintPreview
 
     End Function
 
+    'Shows Preview, for hosts that call it by this name
+    Public Sub PrintPreview()
+        ShowPreview()
+    End Sub
+
     'Prints Current Page
     Public Function PrintCurrentPage() As Boolean
 
@@ -238,6 +243,9 @@ Public Class PrintPreview
         ' host's handlers must read PrintRange, FromPage and ToPage.
         Printer.PrinterSettings.FromPage = CurrentPreviewPage
         Printer.PrinterSettings.ToPage = CurrentPreviewPage
+        ' The preview control leaves its own controller on the document (Mono keeps it for good),
+        ' so it is set back here or the pages would render into the preview again.
+        Printer.PrintController = New StandardPrintController()
         Printer.Print()
         Return True
 
@@ -263,6 +271,7 @@ Public Class PrintPreview
 
         'Delegate have been set
         Printer.PrinterSettings.PrintRange = PrintRange.AllPages
+        Printer.PrintController = New StandardPrintController()
         Printer.Print()
         Return True
 
@@ -435,6 +444,17 @@ Public Class PrintPreview
         'Set the action to the default (prevents duplicate calls)
         m_intPrintAction = PrintAction.PrintToFile
 
+    End Sub
+
+    'Prepares each printed page before the host's delegate draws it
+    Private Sub Printer_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles Printer.PrintPage
+        ' Mono's print graphics place text in points whatever the page unit, while lines follow
+        ' it. Points scaled to hundredths of an inch are the Display unit, so both land where the
+        ' host measured them. This handler is attached before the host's, so it runs first.
+        If m_intPrintAction = PrintAction.PrintToPrinter Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
     End Sub
 
     'Jump to page

@@ -41,12 +41,25 @@ Public MustInherit Class PrintBase
             PD.DefaultPageSettings.Margins.Left = 50
             PD.DefaultPageSettings.Margins.Right = 50
 
+            ' Attached before the subclass's handlers, so it runs first on every page.
+            AddHandler PD.PrintPage, AddressOf OnPreparePage
+
         End If
 
-        ' -1 means print every page. Any other value is the zero-based index of the only page to
+        ' -1 means print every page. Any other value is the 1-based number of the only page to
         ' draw.
         m_intPageToPrint = -1
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's print graphics place text in points whatever the page unit, while lines follow it.
+    ''' Points scaled to hundredths of an inch are the Display unit, so both land where the
+    ''' subclass measured them.
+    ''' </summary>
+    Private Sub OnPreparePage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
     End Sub
 
     Protected Overridable Sub ResetPrint()
@@ -55,8 +68,8 @@ Public MustInherit Class PrintBase
     End Sub
 
     ''' <summary>
-    ''' Zero-based, so 0 selects the first page. It is compared with the number of pages already
-    ''' laid out, not with a one-based page number.
+    ''' 1-based, as the viewer's CurrentPreviewPage, so 1 selects the first page. It is compared
+    ''' with the number of pages laid out so far, this one included.
     ''' </summary>
     Public WriteOnly Property PageToPrint() As Integer
         Set(ByVal value As Integer)
@@ -75,8 +88,8 @@ Public MustInherit Class PrintBase
 
     Protected Sub PrintFooter(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        ' m_intTotalPages is the zero-based index of the current page only until the subclass
-        ' advances the count, so the footer matches only when drawn before that.
+        ' The subclass advances m_intTotalPages before drawing the footer, so it is then the
+        ' current page's number.
         If m_intPageToPrint = -1 OrElse m_intPageToPrint = m_intTotalPages Then
             Dim strFooter As String
             Dim fntFooter As New System.Drawing.Font("COURIER NEW", 7, FontStyle.Bold)
