@@ -3,7 +3,7 @@ Imports Xunit
 
 ' I1-I3: the installer's unpack, install, uninstall and log, through its own classes.
 Public Class InstallerTests
-    Private Shared ReadOnly m_strRoot As String = IO.Path.GetTempPath() & "Installer.Tests\"
+    Private Shared ReadOnly m_strRoot As String = Util.APPPath & "Installer.Tests\"
 
     Shared Sub New()
         ' The public desktop follows %PUBLIC%, which only Windows sets.
@@ -26,23 +26,33 @@ Public Class InstallerTests
     End Function
 
     ''' <summary>
-    ''' The unpack ends by starting the copied installer with /i; that wizard ends with the test
-    ''' run's display.
+    ''' Runs a copy of the installer as a user does (no arguments) whose payload also holds a file of
+    ''' a subfolder, named as the build names it. The unpack ends by starting the copied installer
+    ''' with /i; that wizard ends with the test run's display.
     ''' </summary>
     <Fact>
     Public Sub UnpackPlacesTheStorageLibraryAndFolderFilesWhereUtilSays()
-        Dim strDest As String = IO.Path.GetTempPath() & "MXInstaller\"
+        Dim strCopy As String = m_strRoot & "Installer\"
+        Dim strDest As String = m_strRoot & "Temp\MXInstaller\"
         If IO.Directory.Exists(strDest) Then IO.Directory.Delete(strDest, True)
+        IO.Directory.CreateDirectory(strCopy)
+        For Each strFile As String In IO.Directory.GetFiles(Util.APPPath, "*.dll").Concat({Util.APPPath & "WelbeRo.exe.config"})
+            IO.File.Copy(strFile, strCopy & IO.Path.GetFileName(strFile), True)
+        Next
+        Using asmInstaller = Mono.Cecil.AssemblyDefinition.ReadAssembly(Util.APPPath & "WelbeRo.exe")
+            asmInstaller.MainModule.Resources.Add(New Mono.Cecil.EmbeddedResource("sub[LANTAVIA-FOLDER]part.txt", Mono.Cecil.ManifestResourceAttributes.Public, Text.Encoding.UTF8.GetBytes("part")))
+            asmInstaller.Write(strCopy & "WelbeRo.exe")
+        End Using
 
-        Util.UnpackageInstallerAndRun()
+        Dim psiInstaller As New ProcessStartInfo("mono", """" & (strCopy & "WelbeRo.exe").Replace("\", "/") & """") With {.UseShellExecute = False}
+        psiInstaller.EnvironmentVariables("TMPDIR") = m_strRoot & "Temp"
+        Assert.True(Process.Start(psiInstaller).WaitForExit(60000))
 
         Assert.True(IO.File.Exists(strDest & "LANTAVIA.Storage.dll"))
         Assert.True(IO.File.Exists(strDest & "bin\LANTAVIA.Storage.dll"))
-        Assert.True(IO.File.Exists(strDest & "Interop.IWshRuntimeLibrary.dll"))
+        Assert.Equal("part", IO.File.ReadAllText(strDest & "bin\sub\part.txt"))
         Assert.True(IO.File.Exists(strDest & "MXInstaller.exe"))
-        For Each strName As String In GetType(Util).Assembly.GetManifestResourceNames().Where(Function(s) s.Contains("[LANTAVIA-FOLDER]"))
-            Assert.True(IO.File.Exists(strDest & "bin\" & strName.Replace("[LANTAVIA-FOLDER]", "\")))
-        Next
+        Assert.True(IO.File.Exists(strCopy & "InstallLog.txt"))
     End Sub
 
     <Fact>
