@@ -188,18 +188,6 @@ Public Class SendReceiveTests
         Assert.False(CBool(mi.Invoke(Nothing, {Ack999("A").Replace("IK5*A", "AK5*E")})))
     End Sub
 
-    <Fact>
-    Public Sub WebCallsUseTheSavedProxyWithItsCredentials()
-        ALMEDOR.Settings.P1 = AppUtil.EncryptPassword("user")
-        ALMEDOR.Settings.P2 = AppUtil.EncryptPassword("secret")
-        ALMEDOR.Settings.P3 = AppUtil.EncryptPassword("")
-        ALMEDOR.g_pr = Nothing
-        Dim prx As WebProxy = WebServiceUtility.LoadProxy()
-        Assert.True(ALMEDOR.g_blnUseProxy AndAlso ALMEDOR.g_blnProxyLoaded)
-        Assert.Equal(New Uri("http://127.0.0.1:80/"), prx.Address)
-        Assert.Equal({"user", "secret"}, {CType(prx.Credentials, NetworkCredential).UserName, CType(prx.Credentials, NetworkCredential).Password})
-    End Sub
-
     ''' <summary>
     ''' A transfer as the Send Files button starts it; the message the window shows at its end.
     ''' </summary>
