@@ -27,6 +27,7 @@ Public Class MX_FILE
     Public Const FILE_TYPE_277ca As String = "277"
     Public Const FILE_TYPE_HL7_2XX As String = "MSH"
     Public Const FILE_TYPE_MX_DATA As String = "MDT"
+    Public Const FILE_TYPE_702 As String = "702"
 
     Public Const FILE_TYPE_NAME_837 As String = "Health Claim For Professionals"
     Public Const FILE_TYPE_NAME_835 As String = "Electronic Remittance Advice"
@@ -373,6 +374,8 @@ Public Class MX_FILE
                 strFileType = FILE_TYPE_RECEIPT
             ElseIf IsValFile(strData) Then
                 strFileType = FILE_TYPE_VAL
+            ElseIf strData.StartsWith("ICSSW,APR") Then
+                strFileType = FILE_TYPE_702
             End If
         End If
 
@@ -548,9 +551,8 @@ Public Class MX_FILE
     Private Function DetectAndSetCarrier(strData As String) As Boolean
         Dim cliCarrier As CarrierItem = Nothing
         Dim strFileData As String = strData
-        Dim fvFileVersion As FileVersions = 0
 
-        FileType = GetTypeFromFileData(strFileData, fvFileVersion)
+        FileType = GetTypeFromFileData(strFileData, FileVersion)
         Select Case FileType
             ' "277" is the same value as FILE_TYPE_277 and FILE_TYPE_277ca. These inbound types
             ' take the carrier from the ISA header; the outbound types read it from the submitter
@@ -809,6 +811,9 @@ Public Class MX_FILE
 
             Case FILE_TYPE_TA1
                 Return PreviewOptions.PRINT_FILE_TYPE.TXT
+
+            Case FILE_TYPE_702
+                Return PreviewOptions.PRINT_FILE_TYPE.MXC702
 
             ' Every type not listed, including 270, 271, 276 and 837, previews as text.
             Case Else

@@ -103,6 +103,7 @@ Public Class PrintPlain
 
     Protected Overrides Sub ResetPrint()
         MyBase.ResetPrint()
+        m_intCurrentPosition = 0
         m_intCurrentSplitPage = 0
     End Sub
 
@@ -165,7 +166,7 @@ Public Class PrintPlain
         m_intTotalPages += 1
 
         'UI
-        RaiseEvent PageCountUpdated(m_intTotalPages)
+        If m_intPageToPrint = -1 Then RaiseEvent PageCountUpdated(m_intTotalPages)
 
         If blnMorePages Then
             If m_intPageToPrint = -1 Then

@@ -280,13 +280,15 @@ Public Class frmReports
     ''' <summary>
     ''' A List(Of T) raises no change events, so the item is removed while the ListBox is unbound
     ''' and the list is then bound again to show the change. This needs DataSource to hold the
-    ''' loaded List(Of MX_FILE).
+    ''' loaded List(Of MX_FILE). A fresh BindingContext drops the position kept for the same list,
+    ''' which Mono would select out of range once the last row is gone.
     ''' </summary>
     Private Sub RemoveItemFromFilesList(ByVal tx As MX_FILE)
         Dim lstMXFiles As List(Of MX_FILE) = DirectCast(Me.lstAvailableFiles.DataSource, List(Of MX_FILE))
 
         Me.lstAvailableFiles.BeginUpdate()
         Me.lstAvailableFiles.DataSource = Nothing
+        Me.lstAvailableFiles.BindingContext = New BindingContext()
         Me.lstAvailableFiles.Items.Clear()
         lstMXFiles.Remove(tx)
         Me.lstAvailableFiles.DataSource = lstMXFiles

@@ -90,7 +90,8 @@ Friend Module Printed
     End Sub
 
     ''' <summary>
-    ''' Answers the next message box captioned strCaption with its strButton button.
+    ''' Answers the next message box captioned strCaption with its strButton button (on the form or
+    ''' one panel down, as frmFLMsgBox has them).
     ''' </summary>
     Public Sub Answer(strCaption As String, strButton As String)
         Dim tmr As New Timer With {.Interval = 250}
@@ -98,7 +99,7 @@ Friend Module Printed
                                  Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = strCaption AndAlso f.Visible)
                                  If frm Is Nothing Then Return
                                  tmr.Dispose()
-                                 frm.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
+                                 frm.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
                              End Sub
         tmr.Start()
     End Sub

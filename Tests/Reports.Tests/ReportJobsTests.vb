@@ -11,17 +11,33 @@ Public Class ReportJobsTests
         ReportsFolder("ack.999", "claimack.277", "remit.835")
         Using frm As frmReports = OpenReports()
             Dim lst As ListBox = Find(Of ListBox)(frm, "lstAvailableFiles")
-            Assert.Equal({"ACME INSURANCE - 277ca Claim Acknowledgement - 01/15/2023 12:00:00",
-                          "ACME INSURANCE - 999 5010 Functional Acknowledgement - 01/15/2023 12:00:00",
-                          "ACME INSURANCE - Electronic Remittance Advice - EFT #EFT12345 - 01/15/2023 12:00:00"}, lst.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.Equal({"ACME INSURANCE - 277ca Claim Acknowledgement 5010 - 01/15/2023 12:00:00",
+                          "ACME INSURANCE - 999 5010 Functional Acknowledgement 5010 - 01/15/2023 12:00:00",
+                          "ACME INSURANCE - Electronic Remittance Advice 5010 - EFT #EFT12345 - 01/15/2023 12:00:00"}, lst.Items.Cast(Of Object).Select(Function(o) o.ToString))
 
             SelectFile(frm, "835")
             Assert.Equal({"DOE, JOHN - 01/10/2023", "ROE, JANE - 01/11/2023"}, Find(Of ListBox)(frm, "lstClaims").Items.Cast(Of Object).Select(Function(o) o.ToString))
             Assert.StartsWith("Electronic Remittance Advice - ACME INSURANCE (EFT #EFT12345, $150.00 paid)", Find(Of Label)(frm, "lblSelected").Text)
+            ' With the 5010 warning on, a 5010 835 asks first, and "No" leaves it closed.
+            ALMEDOR.Settings.Show5010ReportWarning = True
+            Answer("5010 Compatibility Issue", "No, Don't display the file.")
+            Dim blnOpened As Boolean
+            InViewer(Sub() Find(Of Button)(frm, "btnViewEntire").PerformClick(), Sub(v, pp) blnOpened = True)
+            Assert.False(blnOpened)
 
             Find(Of CheckBox)(frm, "chkOnlyRemits").Checked = True
             WaitFor(Function() lst.Items.Count = 1 AndAlso TypeOf lst.Items(0) Is MX_FILE)
             Assert.Equal("835", DirectCast(lst.Items(0), MX_FILE).FileType)
+
+            ' Delete on the bottom row: that file goes, the rest stay listed.
+            Find(Of CheckBox)(frm, "chkOnlyRemits").Checked = False
+            WaitFor(Function() lst.Items.Count = 3 AndAlso TypeOf lst.Items(2) Is MX_FILE)
+            lst.SelectedIndex = 2
+            Dim strDeleted As String = DirectCast(lst.SelectedItem, MX_FILE).FullPath
+            Answer("View Reports - Delete", "Yes")
+            lst.ContextMenuStrip.Items("cmnDelete").PerformClick()
+            Assert.False(File.Exists(strDeleted))
+            Assert.Equal(2, lst.Items.Cast(Of Object).OfType(Of MX_FILE).Count)
         End Using
     End Sub
 
@@ -89,8 +105,7 @@ Public Class ReportJobsTests
 
     <Fact>
     Public Sub A702PreviewsAndPrintsThroughShowInApp()
-        Dim strPages() As String = PrintedPdfs(1, "Appointment", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.MXC702, File.ReadAllText(DataFile("appt.702")), Point.Empty)),
-                                                                            Sub(v, pp) ClickTool(pp, "tsbPrint")))(0)
+        Dim strPages() As String = ViewAndPrint("appt.702", "702", "Appointment")
         Assert.Contains("Patient Appt Date & Time Provider Method Results", Flat(strPages(0)))
         Assert.Contains("DOE, JOHN 01-20-2023 10:30 AM DR SMITH Voice Confirmed by", Flat(strPages(0)))
         Assert.Contains("ROE, JANE 01-21-2023 09:00 AM DR JONES SMS No answer", Flat(strPages(0)))

@@ -60,18 +60,27 @@ Public Class ReportRulesTests
 
     <Fact>
     Public Sub PrintCurrentPageOfATextReportPrintsThatPageAlone()
-        Dim strText As String = String.Join(vbCrLf, {"RECEIPT REPORT"}.Concat(Enumerable.Range(1, 120).Select(Function(i) "LINE " & i.ToString("000"))))
-        Dim strLabel As String = ""
-        Dim strPages() As String = PrintedPdfs(1, "LINE", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.TXT, strText, Point.Empty)),
+        ' Three pages: page 2 alone, then page 1 alone, then all; the preview keeps its three pages.
+        Dim strText As String = String.Join(vbCrLf, {"RECEIPT REPORT"}.Concat(Enumerable.Range(1, 240).Select(Function(i) "LINE " & i.ToString("000"))))
+        Dim strLabels As New List(Of String)
+        Dim lstPrinted As List(Of String()) = PrintedPdfs(3, "LINE", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.TXT, strText, Point.Empty)),
                                                                      Sub(frm, pp)
+                                                                         Dim ts As ToolStrip = Find(Of ToolStrip)(pp, "tsPrint")
                                                                          ClickTool(pp, "tsbNext")
-                                                                         strLabel = Find(Of ToolStrip)(pp, "tsPrint").Items("tslPage").Text
                                                                          Find(Of Button)(frm, "btnPrint").PerformClick()
-                                                                     End Sub))(0)
-        Assert.Equal("2/2", strLabel)
-        Assert.Single(strPages)
-        Assert.StartsWith("LINE 089", strPages(0))
-        Assert.EndsWith("LINE 120", strPages(0).TrimEnd())
+                                                                         strLabels.Add(ts.Items("tslPage").Text)
+                                                                         ClickTool(pp, "tsbFirst")
+                                                                         Find(Of Button)(frm, "btnPrint").PerformClick()
+                                                                         ClickTool(pp, "tsbLast")
+                                                                         strLabels.Add(ts.Items("tslPage").Text)
+                                                                         ClickTool(pp, "tsbPrint")
+                                                                     End Sub))
+        Assert.Equal({"2/3", "3/3"}, strLabels)
+        Assert.Equal({1, 1, 3}, lstPrinted.Select(Function(p) p.Length))
+        Assert.StartsWith("LINE 089", lstPrinted(0)(0))
+        Assert.StartsWith("RECEIPT REPORT", lstPrinted(1)(0))
+        Assert.StartsWith("LINE 089", lstPrinted(2)(1))
+        Assert.EndsWith("LINE 240", lstPrinted(2)(2).TrimEnd())
     End Sub
 
 End Class

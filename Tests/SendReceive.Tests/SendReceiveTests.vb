@@ -122,7 +122,7 @@ Public Class SendReceiveTests
         Dim strChosen As String
         Using frm As New frmReset()
             frm.Show()
-            Assert.Contains(frm.lstOld.Items.Cast(Of Object)(), Function(x) frm.lstOld.GetItemText(x).Contains("Electronic Remittance Advice - EFT #EFT12345 - "))
+            Assert.Contains(frm.lstOld.Items.Cast(Of Object)(), Function(x) frm.lstOld.GetItemText(x).Contains("Electronic Remittance Advice 5010 - EFT #EFT12345 - "))
             frm.lstOld.SelectedIndex = frm.lstOld.Items.Count - 1
             strChosen = CType(frm.lstOld.SelectedItem, MX_FILE).Name
             frm.btnAdd.PerformClick()
