@@ -21,14 +21,15 @@ Public Class Installer
     Private m_frmOwner As IWin32Window
 
     ''' <summary>
-    ''' The install folder, ending with a backslash: the recorded one, else one under Program Files.
+    ''' The install folder, ending with a backslash: the recorded one, else one under Program Files
+    ''' (under Mono, which has none, under the common application data folder, /usr/share).
     ''' </summary>
     Public Property InstallPath As String
 
     Public Sub New(frmOwner As IWin32Window)
         m_frmOwner = frmOwner
         InstallPath = Registry.GetString(Registry.RegistryLocations.LocalMachine, REGISTRY_PATH & "\" & REGISTRY_KEY, "InstallPath")
-        If String.IsNullOrEmpty(InstallPath) Then InstallPath = Util.GetProgramFiles86() & "BradaRen\"
+        If String.IsNullOrEmpty(InstallPath) Then InstallPath = If(Util.GetProgramFiles86(), Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\") & "BradaRen\"
     End Sub
 
     Public Sub BrowseForInstallPath()
@@ -38,6 +39,7 @@ Public Class Installer
 
     Public Sub Install()
         Dim strSource As String = Util.APPPath & "bin\"
+        Dim lstFiles As New List(Of String)
 
         If Not InstallPath.EndsWith("\") Then InstallPath &= "\"
         InstallerMain.Log.Add("Installing to " & InstallPath)
@@ -45,17 +47,26 @@ Public Class Installer
             Dim strDest As String = InstallPath & strFile.Substring(strSource.Length)
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strDest))
             IO.File.Copy(strFile, strDest, True)
+            lstFiles.Add(strFile.Substring(strSource.Length))
         Next
 
         Util.CreateShortCut(InstallPath & CLIENT_EXE, Util.GetPublicDesktop(), PRODUCT_NAME, "", InstallPath)
         Util.CreateShortCut(InstallPath & CLIENT_EXE, Util.GetPublicStartMenu(), PRODUCT_NAME, "", InstallPath)
         Registry.SetString(Registry.RegistryLocations.LocalMachine, REGISTRY_PATH & "\" & REGISTRY_KEY, "InstallPath", InstallPath)
+        Registry.SetString(Registry.RegistryLocations.LocalMachine, REGISTRY_PATH & "\" & REGISTRY_KEY, "Files", String.Join("|", lstFiles))
         InstallerMain.Log.Add("Installation Complete")
     End Sub
 
     Public Sub Uninstall()
         InstallerMain.Log.Add("Removing " & InstallPath)
-        If IO.Directory.Exists(InstallPath) Then IO.Directory.Delete(InstallPath, True)
+        ' Only the files the install copied go; a folder goes when nothing else is left in it.
+        Dim astrFiles As String() = Split(Registry.GetString(Registry.RegistryLocations.LocalMachine, REGISTRY_PATH & "\" & REGISTRY_KEY, "Files"), "|")
+        For Each strFile As String In astrFiles
+            If IO.File.Exists(InstallPath & strFile) Then IO.File.Delete(InstallPath & strFile)
+        Next
+        For Each strFolder As String In astrFiles.Select(Function(strFile) IO.Path.GetDirectoryName(InstallPath & strFile)).Distinct().OrderByDescending(Function(strPath) strPath.Length)
+            If IO.Directory.Exists(strFolder) AndAlso Not IO.Directory.EnumerateFileSystemEntries(strFolder).Any() Then IO.Directory.Delete(strFolder)
+        Next
         IO.File.Delete(Util.GetPublicDesktop() & PRODUCT_NAME & ".lnk")
         IO.File.Delete(Util.GetPublicStartMenu() & PRODUCT_NAME & ".lnk")
         Registry.DeleteKey(Registry.RegistryLocations.LocalMachine, REGISTRY_PATH, REGISTRY_KEY)

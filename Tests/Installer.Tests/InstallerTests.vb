@@ -70,13 +70,17 @@ Public Class InstallerTests
     <Fact>
     Public Sub UninstallRemovesTheRecordedInstall()
         Dim strInstallPath As String = Install().InstallPath
+        IO.File.WriteAllText(strInstallPath & "notes.txt", "the user's")
 
         Dim insInstaller As New WelbeRo.Installer(Nothing)
         insInstaller.Uninstall()
 
-        Assert.False(IO.Directory.Exists(strInstallPath))
+        ' The install's files and its emptied sub\ go; the user's file, and so the folder, stay.
+        Assert.Equal({"notes.txt"}, IO.Directory.GetFileSystemEntries(strInstallPath).Select(AddressOf IO.Path.GetFileName))
         Assert.False(IO.File.Exists(Util.GetPublicDesktop() & "BradaRen Client.lnk"))
         Assert.False(IO.File.Exists(Util.GetPublicStartMenu() & "BradaRen Client.lnk"))
+        ' With the record gone the wizard offers its default, which must not hang on the current folder.
+        Assert.True(IO.Path.IsPathRooted(New WelbeRo.Installer(Nothing).InstallPath))
     End Sub
 
     <Fact>
