@@ -137,7 +137,8 @@ Public Class StartupTests
 
         WithDialogs(Sub() MedXPressClientC.Main({"/a", StandInFixture.ACCOUNT2.ToLower}),
                     Sub(frm)
-                        If TypeOf frm Is frmMain AndAlso frm.Visible Then frm.Close()
+                        ' Closed once its start-up is done; the timer also ticks in Load's DoEvents.
+                        If TypeOf frm Is frmMain AndAlso CBool(GetType(frmMain).GetField("m_blnStarted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)) Then frm.Close()
                     End Sub)
 
         Assert.Equal(StandInFixture.ACCOUNT2, ALMEDOR.CurrentAccount.Name)
