@@ -12,10 +12,13 @@ Public Class frmAccountManagement
 
     Sub New(ByVal accConfig As AccountConfiguration)
         InitializeComponent()
-        m_blnDirtySettings = False
-        m_blnDirtyAccounts = False
         'Store config
         m_AccountConfig = accConfig
+        ' Showing the saved value raises chkUseLastAccount_CheckedChanged, which marks the settings
+        ' dirty, so the flags are cleared after it.
+        chkUseLastAccount.Checked = accConfig.UseLastAccount
+        m_blnDirtySettings = False
+        m_blnDirtyAccounts = False
         'Set up controls
         DrawItems()
     End Sub

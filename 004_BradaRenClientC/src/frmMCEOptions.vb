@@ -11,6 +11,7 @@ Public Class frmMCEOptions
             ' one NGS number.
             If Not ALMEDOR.Settings.MCESubmitters.ContainsKey(Me.txtMCESubmitter.Text) AndAlso Not ALMEDOR.Settings.MCESubmitters.ContainsValue(New AccountSettings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text)) Then
                 ALMEDOR.Settings.MCESubmitters.Add(Me.txtMCESubmitter.Text, New AccountSettings.MCESubmitter(Me.txtMCESubmitter.Text, Me.txtNGSSubmitter.Text))
+                ALMEDOR.Settings.Save()
             Else
                 MessageBox.Show("This Submitter Switch already exists.")
             End If
@@ -44,6 +45,7 @@ Public Class frmMCEOptions
             If MessageBox.Show("This submitter will no longer be switched when you send claims. Are you sure you want to delete the option '" & CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, AccountSettings.MCESubmitter)).Value.ToString & "'?",
                                "Remove " + lstSubmitterSwitch.SelectedItem.ToString + "?", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                 ALMEDOR.Settings.MCESubmitters.Remove(CType(Me.lstSubmitterSwitch.SelectedItem, KeyValuePair(Of String, AccountSettings.MCESubmitter)).Key)
+                ALMEDOR.Settings.Save()
                 Me.lstSubmitterSwitch.SuspendLayout()
                 Me.lstSubmitterSwitch.DataSource = Nothing
                 ' Stay unbound once the last pair is removed.

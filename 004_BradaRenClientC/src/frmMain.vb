@@ -611,8 +611,13 @@ Public Class frmMain
     End Sub
 
     Private Sub ShowForm()
+        ' Under Mono, Show raises Resize while the window hidden in the tray still reads
+        ' Minimized, so SetInitialState is held off until the state is set to Normal.
+        Dim blnStarted As Boolean = m_blnStarted
+        m_blnStarted = False
         Me.Show()
         Me.WindowState = FormWindowState.Normal
+        m_blnStarted = blnStarted
         CheckAccountSettings(False)      'Check for account updates
         SetFormState()      'Recheck Upload and Download Lists
     End Sub

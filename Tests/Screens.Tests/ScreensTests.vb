@@ -80,7 +80,7 @@ Public Class ScreensTests
     Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
         Dim tmr As New Timer With {.Interval = 20}
         AddHandler tmr.Tick, Sub()
-                                 Dim frm As T = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                                 Dim frm As T = Application.OpenForms.OfType(Of T).LastOrDefault()
                                  If frm Is Nothing OrElse Not frm.Visible Then Return
                                  tmr.Stop()
                                  act(frm)
@@ -294,9 +294,13 @@ Public Class ScreensTests
             frm.txtNGSSubmitter.Text = "NGS77"
             frm.btnAdd.PerformClick()
             Assert.Equal(1, frm.lstSubmitterSwitch.Items.Count)
+            Assert.Equal("NGS77", Reloaded().MCESubmitters("MCE01").NGSNumber)
+            ' A right click on the selected pair removes it after the Yes.
+            frm.lstSubmitterSwitch.SelectedIndex = 0
+            WhenShown(Of Form)(Sub(box) AllControls(box).OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick())
+            CallPrivate(frm, "lstSubmitterSwitch_MouseDown", frm.lstSubmitterSwitch, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
         End Using
-        ALMEDOR.Settings.Save()
-        Assert.Equal("NGS77", Reloaded().MCESubmitters("MCE01").NGSNumber)
+        Assert.Empty(Reloaded().MCESubmitters)
         ' Equal when either number matches: the form refuses such a second pair.
         Assert.True(New AccountSettings.MCESubmitter("mce01", "X").Equals(New AccountSettings.MCESubmitter("MCE01", "NGS77")))
         Assert.False(New AccountSettings.MCESubmitter("MCE02", "NGS78").Equals(New AccountSettings.MCESubmitter("MCE01", "NGS77")))
@@ -421,6 +425,7 @@ Public Class ScreensTests
         cfg = New AccountConfiguration(True)
         Using frm As New frmAccountManagement(cfg)
             frm.Show()
+            frm.chkUseLastAccount.Checked = True
             WhenShown(Of frmPassword)(Sub(p)
                                           p.txtSerial.Text = SERIAL.ToLower()
                                           p.btnOk.PerformClick()
@@ -430,6 +435,13 @@ Public Class ScreensTests
             frm.Close()
         End Using
         Assert.Equal({"SCREENSTESTACCOUNT02"}, New AccountConfiguration(True).Accounts.Select(Function(x) x.Name))
+        ' Opened again, the box shows the saved option, and Ok leaves it saved.
+        Using frm As New frmAccountManagement(New AccountConfiguration(True))
+            frm.Show()
+            Assert.True(frm.chkUseLastAccount.Checked)
+            frm.btnOk.PerformClick()
+        End Using
+        Assert.True(New AccountConfiguration(True).UseLastAccount)
     End Sub
 
 #End Region
