@@ -16,7 +16,13 @@ export DISPLAY=:$(cat TestResults/display)
 status=0
 for dll in Tests/*/bin/Release/net48/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || status=1
+  # Mono can hang at the end of a run, while it unloads the tests' AppDomain (seen: 1 run in
+  # about 40, spinning in the timer thread); such a run is stopped and made once more.
+  for try in 1 2; do
+    timeout 300 mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml"; rc=$?
+    [ $rc -ne 124 ] && break
+  done
+  [ $rc -eq 0 ] || status=1
 done
 kill $xvfb
 python3 - <<'PY'

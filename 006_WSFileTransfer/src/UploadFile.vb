@@ -166,65 +166,70 @@ Public Class UploadFile
                 m_lstTransferStates.Remove(ts)
             End SyncLock
 
-            ' A reply from an attempt that was restarted is dropped.
-            If (Not m_intCurrentSession = ts.Session) Then
-                Log(ts.Block.ToString & "Block Complete After Failure, Throwing it Out")
-                Return
-            End If
+            ' Replies come back on several threads. One is handled at a time, so a restart of the
+            ' file (a new session, the block list cleared) cannot pass between another reply's
+            ' session check and its use of the block list.
+            SyncLock m_lstBlocks
+                ' A reply from an attempt that was restarted is dropped.
+                If (Not m_intCurrentSession = ts.Session) Then
+                    Log(ts.Block.ToString & "Block Complete After Failure, Throwing it Out")
+                    Return
+                End If
 
-            If Not e.Error Is Nothing Then
-                Log("Send Block Error", e.Error.ToString)
-                RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, e.Error))
-                Return
-            End If
+                If Not e.Error Is Nothing Then
+                    Log("Send Block Error", e.Error.ToString)
+                    RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, e.Error))
+                    Return
+                End If
 
-            If Not ts.Block = e.intBlock Then
-                Log("Transfer State and Return Value didn't match")
-                CheckAttemptsAndRestartFile()
-                Return
-            End If
-
-            Select Case e.Result
-                Case FileTransfer.SendBlockReturnCode.Success
-                    Dim blnBlocksComplete As Boolean
-                    SyncLock m_lstBlocks
-                        m_lstBlocks(e.intBlock).State = BlockInfo.States.Complete
-                        RaiseProgress(BlockInfo.GetBlockCompleteProgress(m_lstBlocks))
-                        blnBlocksComplete = BlockInfo.IsBlocksComplete(m_lstBlocks)
-                    End SyncLock
-
-                    If (blnBlocksComplete) Then
-                        ' The server checks the whole file against the hash sent with the file info
-                        ' when the upload is confirmed.
-                        If (IsStreamOwner) Then m_stmTransfer.Dispose()
-                        RaiseComplete(New CompleteEventArgs(m_GuidFileID, m_stmTransfer))
-                    Else
-                        Dim thisBlock As BlockInfo = BlockInfo.FindFirstBlockWithStateAndSet(m_lstBlocks, BlockInfo.States.Waiting, BlockInfo.States.Transfering)
-                        If (thisBlock Is Nothing) Then
-                            ' No block waiting and none transferring, yet not complete: start over.
-                            If BlockInfo.FindFirstBlockWithState(m_lstBlocks, BlockInfo.States.Transfering) Is Nothing Then
-                                Log("Major Failure: No more blocks to transfer but file wasn't marked complete.")
-                                CheckAttemptsAndRestartFile()
-                            End If
-                        Else
-                            SendBlock(thisBlock.Number)
-                        End If
-                    End If
-
-                ' The block did not arrive whole or readable, so it is sent again.
-                Case FileTransfer.SendBlockReturnCode.Failed_File_Lock, FileTransfer.SendBlockReturnCode.Failed_Reading_Block, FileTransfer.SendBlockReturnCode.Failed_Hash, FileTransfer.SendBlockReturnCode.Failed_Encryption
-                    Log(e.Result.ToString, e.strException)
-                    CheckAttemptsAndRestartBlock(e.intBlock)
-
-                ' The server lost the file of this session, so the file info is sent again.
-                Case FileTransfer.SendBlockReturnCode.Failed_File_Is_Null, FileTransfer.SendBlockReturnCode.Failed_No_File_In_Queue, FileTransfer.SendBlockReturnCode.Failed_Invalid_File_Info
-                    Log(e.Result.ToString, e.strException)
+                If Not ts.Block = e.intBlock Then
+                    Log("Transfer State and Return Value didn't match")
                     CheckAttemptsAndRestartFile()
+                    Return
+                End If
 
-                Case Else
-                    Log(e.Result.ToString, e.strException)
-                    RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, String.Format("Failed to send Block: {0} {1}", e.Result.ToString, e.strException).Trim()))
-            End Select
+                Select Case e.Result
+                    Case FileTransfer.SendBlockReturnCode.Success
+                        Dim blnBlocksComplete As Boolean
+                        SyncLock m_lstBlocks
+                            m_lstBlocks(e.intBlock).State = BlockInfo.States.Complete
+                            RaiseProgress(BlockInfo.GetBlockCompleteProgress(m_lstBlocks))
+                            blnBlocksComplete = BlockInfo.IsBlocksComplete(m_lstBlocks)
+                        End SyncLock
+
+                        If (blnBlocksComplete) Then
+                            ' The server checks the whole file against the hash sent with the file info
+                            ' when the upload is confirmed.
+                            If (IsStreamOwner) Then m_stmTransfer.Dispose()
+                            RaiseComplete(New CompleteEventArgs(m_GuidFileID, m_stmTransfer))
+                        Else
+                            Dim thisBlock As BlockInfo = BlockInfo.FindFirstBlockWithStateAndSet(m_lstBlocks, BlockInfo.States.Waiting, BlockInfo.States.Transfering)
+                            If (thisBlock Is Nothing) Then
+                                ' No block waiting and none transferring, yet not complete: start over.
+                                If BlockInfo.FindFirstBlockWithState(m_lstBlocks, BlockInfo.States.Transfering) Is Nothing Then
+                                    Log("Major Failure: No more blocks to transfer but file wasn't marked complete.")
+                                    CheckAttemptsAndRestartFile()
+                                End If
+                            Else
+                                SendBlock(thisBlock.Number)
+                            End If
+                        End If
+
+                    ' The block did not arrive whole or readable, so it is sent again.
+                    Case FileTransfer.SendBlockReturnCode.Failed_File_Lock, FileTransfer.SendBlockReturnCode.Failed_Reading_Block, FileTransfer.SendBlockReturnCode.Failed_Hash, FileTransfer.SendBlockReturnCode.Failed_Encryption
+                        Log(e.Result.ToString, e.strException)
+                        CheckAttemptsAndRestartBlock(e.intBlock)
+
+                    ' The server lost the file of this session, so the file info is sent again.
+                    Case FileTransfer.SendBlockReturnCode.Failed_File_Is_Null, FileTransfer.SendBlockReturnCode.Failed_No_File_In_Queue, FileTransfer.SendBlockReturnCode.Failed_Invalid_File_Info
+                        Log(e.Result.ToString, e.strException)
+                        CheckAttemptsAndRestartFile()
+
+                    Case Else
+                        Log(e.Result.ToString, e.strException)
+                        RaiseError(New ErrorEventArgs(m_GuidFileID, m_stmTransfer, String.Format("Failed to send Block: {0} {1}", e.Result.ToString, e.strException).Trim()))
+                End Select
+            End SyncLock
 
         Catch ex As Exception
             ' This handler runs on the service's callback, so an exception becomes an error event.

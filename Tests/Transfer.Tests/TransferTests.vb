@@ -84,8 +84,11 @@ Public Class TransferTests
             Dim e As WSFileTransfer.ErrorEventArgs = Run(ul, AddressOf ul.Upload)
             Assert.Equal("Maximum Failed Attempts Reached", e.GetException().Message)
         End Using
-        Assert.Contains("Restarting Block: 0", lstLog)
-        Assert.Contains("Restarting File", lstLog)
+        ' Replies of the dropped attempt may still be logging.
+        SyncLock lstLog
+            Assert.Contains("Restarting Block: 0", lstLog)
+            Assert.Contains("Restarting File", lstLog)
+        End SyncLock
         Assert.Equal("false", V2("ConfirmUpload", "encUser", Enc(ACCOUNT), "encSerial", Enc(SERIAL), "guid", g.ToString()).Value)
     End Sub
 
