@@ -190,12 +190,9 @@ Public Class UploadFile
 
                 Select Case e.Result
                     Case FileTransfer.SendBlockReturnCode.Success
-                        Dim blnBlocksComplete As Boolean
-                        SyncLock m_lstBlocks
-                            m_lstBlocks(e.intBlock).State = BlockInfo.States.Complete
-                            RaiseProgress(BlockInfo.GetBlockCompleteProgress(m_lstBlocks))
-                            blnBlocksComplete = BlockInfo.IsBlocksComplete(m_lstBlocks)
-                        End SyncLock
+                        m_lstBlocks(e.intBlock).State = BlockInfo.States.Complete
+                        RaiseProgress(BlockInfo.GetBlockCompleteProgress(m_lstBlocks))
+                        Dim blnBlocksComplete As Boolean = BlockInfo.IsBlocksComplete(m_lstBlocks)
 
                         If (blnBlocksComplete) Then
                             ' The server checks the whole file against the hash sent with the file info
