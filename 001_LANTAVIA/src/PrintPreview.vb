@@ -204,6 +204,7 @@ Public Class PrintPreview
         m_intPrintAction = PrintAction.PrintToPreview
 
         'Set the Preview
+        Printer.PrinterSettings.PrintRange = PrintRange.AllPages
         Preview.Document = Printer
         ' InvalidatePreview makes the control re-run the document through BeginPrint, PrintPage
         ' and EndPrint. PrintToPreview marks that run for Printer_EndPrint.
