@@ -164,6 +164,7 @@ Public Class SellaRix
             End If
         End Using
         ' Handlers receive this wait handle and set Confirmed on the event arguments.
+        If are IsNot Nothing Then are.Dispose()
         are = New Threading.AutoResetEvent(False)
         spe = New SavePasswordEventArgs(Carrier.Code, Submitter.SubmitterNumber, Submitter.Username, Submitter.Password, m_strNewPassword, Submitter.PartnerID = 0, are)
         RaiseEvent SaveClicked(Me, spe)
