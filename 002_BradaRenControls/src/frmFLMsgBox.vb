@@ -99,6 +99,8 @@ Public Class frmFLMsgBox
         ' Height is measured with wrapping at the label width. The visible area stops at 200 and
         ' scrolls past that.
         Me.Label1.Height = CInt(grFXgraphics.MeasureString(strPrompt, fontListFont, Me.Label1.Width).Height)
+        grFXgraphics.Dispose()
+        fontListFont.Dispose()
         Me.ScrollableControl1.Height = Math.Min(Me.Label1.Height, 200)
         Me.ScrollableControl1.AutoScroll = True
         Me.Label1.Text = strPrompt
@@ -194,6 +196,7 @@ Public Class frmFLMsgBox
             ' the result is 0.
             If blnModal Then
                 frmForm.ShowDialog()
+                frmForm.Dispose()
             Else
                 frmForm.Show()
             End If
