@@ -14,7 +14,7 @@ Imports System.Text
 ''' </summary>
 <IsolatedStorageFilePermission(SecurityAction.PermitOnly, UsageAllowed:=IsolatedStorageContainment.AdministerIsolatedStorageByUser), _
 ReflectionPermission(SecurityAction.PermitOnly, Flags:=ReflectionPermissionFlag.AllFlags), _
-SecurityPermission(SecurityAction.PermitOnly, Flags:=SecurityPermissionFlag.ControlPolicy)> _
+SecurityPermission(SecurityAction.PermitOnly, Flags:=SecurityPermissionFlag.ControlPolicy Or SecurityPermissionFlag.ControlEvidence)> _
 Public Class Storage : Implements IDisposable
 
 #Region "Private Members"
