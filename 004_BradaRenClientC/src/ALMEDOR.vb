@@ -81,7 +81,7 @@ Public Class ALMEDOR
         Next
 
         'Join the differing lists.
-        Return Trim(Join(lstVersions.ToArray))
+        Return Trim(Join(lstVersions.ToArray, ""))
 
     End Function
 
