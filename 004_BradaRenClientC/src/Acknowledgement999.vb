@@ -31,7 +31,7 @@ Public Class Acknowledgement999
             ' character across reads.
             If BytesRead > 0 Then strFullFileData += System.Text.Encoding.GetEncoding(1252).GetString(byChunk, 0, BytesRead)
             lngTotalRead += BytesRead
-        Loop While lngTotalRead < stm.Length
+        Loop While BytesRead > 0
 
         Envelope = New ControlSegmentsX12
         TransactionSets = New List(Of TransactionSet999)
