@@ -96,7 +96,7 @@ Public Class ClaimAcknowledgement277
             ' character across reads.
             If intRead > 0 Then strData &= System.Text.Encoding.GetEncoding(1252).GetString(bytData, 0, intRead)
             lngRead += intRead
-        Loop While lngRead < stm.Length
+        Loop While intRead > 0
         m_Envelope = New ControlSegmentsX12
         TransactionSets = New List(Of TransactionSet277)
 
