@@ -34,7 +34,7 @@ Public Class ClaimAdjustment835
 
         ' Triples start at index 2. For example, "CAS*CO*45*12.50*1*97*3" yields (45, 12.50, 1)
         ' and (97, 3, "").
-        For intIter = 2 To strTokens.Count - 1 Step 3
+        For intIter = 2 To strTokens.Count - 2 Step 3
             newObject = New ClaimAdjustment835
             ' Every triple of the segment shares the single group code in token 1.
             newObject.GroupCode = strTokens(1)
