@@ -373,8 +373,7 @@ Public Class ClaimPaymentInfo835
     End Property
     Public ReadOnly Property CLP_05_MonetaryAmount_03() As String
         Get
-            CLP_05_MonetaryAmount_03 = strArrCLP(5)
-            Return ("")
+            Return (strArrCLP(5))
         End Get
     End Property
     Public ReadOnly Property CLP_06_ClaimFileIndCode() As String
@@ -703,8 +702,8 @@ Public Class ClaimPaymentInfo835
     End Property
     Public ReadOnly Property NM2_08_IDCode() As String
         Get
-            If strArrNM_2 IsNot Nothing AndAlso strArrNM_2.Length >= 9 Then
-                Return (strArrNM_2(8))
+            If strArrNM_2 IsNot Nothing AndAlso strArrNM_2.Length >= 10 Then
+                Return (strArrNM_2(9))
             End If
             Return ("")
         End Get
@@ -768,8 +767,8 @@ Public Class ClaimPaymentInfo835
     End Property
     Public ReadOnly Property NM3_08_IDCode() As String
         Get
-            If strArrNM_3 IsNot Nothing AndAlso strArrNM_3.Length >= 9 Then
-                Return (strArrNM_3(8))
+            If strArrNM_3 IsNot Nothing AndAlso strArrNM_3.Length >= 10 Then
+                Return (strArrNM_3(9))
             End If
             Return ("")
         End Get
@@ -874,8 +873,8 @@ Public Class ClaimPaymentInfo835
     End Property
     Public ReadOnly Property NM5_08_IDCode() As String
         Get
-            If strArrNM_5 IsNot Nothing AndAlso strArrNM_5.Length >= 9 Then
-                Return (strArrNM_5(8))
+            If strArrNM_5 IsNot Nothing AndAlso strArrNM_5.Length >= 10 Then
+                Return (strArrNM_5(9))
             End If
             Return ("")
         End Get

@@ -1703,20 +1703,20 @@ Public Class Remittance835
         ServiceInfoLine = sResult.ToString
     End Function
     ''' <summary>
-    ''' PT RESP is CLP05 plus the PR amounts gathered from the claim's service lines; CLP05 40.00
-    ''' with service PR amounts 10.00 and 5.00 prints 55.00. The totals follow the title columns: 7
-    ''' + 10 + 26 + 14 = 57, where BILLED ends on a service line, then 11, 8, 9, 18 and 11 end at
-    ''' column 114. Must run after ServiceInfoLine for every service of the claim and after
-    ''' ApplyClaimLevelAdjustments.
+    ''' PT RESP is CLP05, which already holds the PR amounts of the claim and its service lines; the
+    ''' PR amounts gathered from the service lines print only when CLP05 is blank. The totals follow
+    ''' the title columns: 7 + 10 + 26 + 14 = 57, where BILLED ends on a service line, then 11, 8, 9,
+    ''' 18 and 11 end at column 114. Must run after ServiceInfoLine for every service of the claim
+    ''' and after ApplyClaimLevelAdjustments.
     ''' </summary>
     Private Function PatientRespLine(ByRef CurClaimInfo As ClaimPaymentInfo835) As String
         Dim sResult As New System.Text.StringBuilder
 
         sResult.Append("PT RESP")
-        If Val((CurClaimInfo.CLP_05_MonetaryAmount_03)) + m_patientResp = 0 Then
-            sResult.Append("0.00".PadLeft(10))
+        If CurClaimInfo.CLP_05_MonetaryAmount_03 <> "" Then
+            sResult.Append(ToCurrency(CurClaimInfo.CLP_05_MonetaryAmount_03).PadLeft(10))    'patient responsiblilty.
         Else
-            sResult.Append(ToCurrency(CurClaimInfo.CLP_05_MonetaryAmount_03, m_patientResp).PadLeft(10))    'patient responsiblilty.
+            sResult.Append(ToCurrency(m_patientResp).PadLeft(10))
         End If
 
 
