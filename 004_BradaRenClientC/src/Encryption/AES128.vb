@@ -58,6 +58,7 @@ Public Class AES128 : Implements IDisposable
 
         ' create the password which is also the key
         m_bytKey = UTF8Encoding.UTF8.GetBytes(strPassword)
+        If m_bytKey.Length > 32 Then ReDim Preserve m_bytKey(31)
         m_bytIV = UTF8Encoding.UTF8.GetBytes("PLACEHOLDER_IV16")
     End Sub
 
@@ -77,6 +78,7 @@ Public Class AES128 : Implements IDisposable
         Dim bytBuffer As Byte() = New [Byte](lngLen - 1) {}
 
         ' encrypt the data
+        If m_ctCryptoTransform IsNot Nothing Then m_ctCryptoTransform.Dispose()
         m_ctCryptoTransform = m_AESCSP.CreateEncryptor(m_bytKey, m_bytIV)
         m_stmCrypto = New CryptoStream(stmDest, m_ctCryptoTransform, CryptoStreamMode.Write)
 
@@ -86,7 +88,7 @@ Public Class AES128 : Implements IDisposable
         Do
             lngReadSize = stmSrc.Read(bytBuffer, 0, lngLen)
             m_stmCrypto.Write(bytBuffer, 0, lngReadSize)
-            RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
+            If stmSrc.CanSeek Then RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
         Loop While lngReadSize <> 0
 
         m_stmCrypto.FlushFinalBlock()
@@ -296,9 +298,13 @@ Public Class AES128 : Implements IDisposable
     Private Sub EncryptFileInMemory(ByVal strSrc As String,
                     ByVal strDest As String)
         Dim bytFileData(8191) As Byte
+        Dim strRealDestination As String = strDest
 
         Try
             Dim intBytesRead As Integer
+            'get a temp file since we can't overwrite 1 file with a crypto stream
+            If strSrc.ToUpper = strDest.ToUpper Then strRealDestination = strSrc & ".TMPFILE"
+
             ' create memory stream
             Using mstmSrc As New MemoryStream
                 Using fstmSrc As FileStream = New FileStream(strSrc, FileMode.Open)
@@ -313,15 +319,21 @@ Public Class AES128 : Implements IDisposable
                 End Using
 
                 'write to file stream from memory stream
-                Using fstmDest As New FileStream(strDest, FileMode.Create)
+                Using fstmDest As New FileStream(strRealDestination, FileMode.Create)
                     EncryptData(mstmSrc, fstmDest)
                 End Using
 
+                'if we are using the temp file delete the old and replace 
+                If strRealDestination <> strDest Then
+                    If File.Exists(strDest) Then File.Delete(strDest)
+                    File.Move(strRealDestination, strDest)
+                End If
+
             End Using
         Catch ex As Exception
-            'delete the destination file if there was an error
+            'delete the destination or temp file if there was an error
             Try
-                If File.Exists(strDest) Then File.Delete(strDest)
+                If File.Exists(strRealDestination) Then File.Delete(strRealDestination)
             Catch
             End Try
 
@@ -337,6 +349,7 @@ Public Class AES128 : Implements IDisposable
 
         ' decrypt the data
         If stmDest.CanSeek Then stmDest.Seek(0, SeekOrigin.Begin)
+        If m_ctCryptoTransform IsNot Nothing Then m_ctCryptoTransform.Dispose()
         m_ctCryptoTransform = m_AESCSP.CreateDecryptor(m_bytKey, m_bytIV)
         m_stmCrypto = New CryptoStream(stmDest, m_ctCryptoTransform, CryptoStreamMode.Write)
 
@@ -346,7 +359,7 @@ Public Class AES128 : Implements IDisposable
         Do
             lngReadSize = stmSrc.Read(bytBuffer, 0, lngLen)
             m_stmCrypto.Write(bytBuffer, 0, lngReadSize)
-            RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
+            If stmSrc.CanSeek Then RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
         Loop While lngReadSize <> 0
 
         m_stmCrypto.FlushFinalBlock()
@@ -549,6 +562,7 @@ Public Class AES128 : Implements IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not _blnDisposedValue Then
             Try
+                If m_AESCSP IsNot Nothing Then m_AESCSP.Clear()
                 m_AESCSP = Nothing
             Catch
             End Try

@@ -31,6 +31,7 @@ Public Class AES256 : Implements IDisposable
         strPassword = strPassword.Substring(0, 32)
 
         m_bytKey = System.Text.Encoding.UTF8.GetBytes(strPassword)
+        If m_bytKey.Length > 32 Then ReDim Preserve m_bytKey(31)
         m_bytIV = System.Text.Encoding.UTF8.GetBytes("IV_PLACEHOLDER_32_CHARACTERS____")
     End Sub
 
@@ -41,6 +42,7 @@ Public Class AES256 : Implements IDisposable
         Dim bytBuffer(0 To intBufferSize - 1) As Byte
 
         'Set stream cryption
+        If m_ctCryptoTransform IsNot Nothing Then m_ctCryptoTransform.Dispose()
         m_ctCryptoTransform = Me.m_RijndaelManaged.CreateEncryptor(Me.m_bytKey, Me.m_bytIV)
         m_stmCrypto = New CryptoStream(stmDest, m_ctCryptoTransform, CryptoStreamMode.Write)
 
@@ -51,7 +53,7 @@ Public Class AES256 : Implements IDisposable
 
             m_stmCrypto.Write(bytBuffer, 0, intRead)
 
-            RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
+            If stmSrc.CanSeek Then RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
         Loop While intRead <> 0
 
         m_stmCrypto.FlushFinalBlock()
@@ -206,8 +208,12 @@ Public Class AES256 : Implements IDisposable
 #Region " Encrypt: File: In Memory"
     Private Sub EncryptFileInMemory(strSrc As String, strDest As String)
         Dim bytBuffer(0 To 8191) As Byte
+        Dim strTmpFile As String = strDest
         'Set parameters
         Try
+            If strSrc.ToUpper = strDest.ToUpper Then
+                strTmpFile = strSrc & ".TMPFILE"
+            End If
 
 
             Dim intRead As Integer
@@ -221,15 +227,20 @@ Public Class AES256 : Implements IDisposable
                 End Using
 
                 'Write out file from memory
-                Using stmDest As New FileStream(strDest, FileMode.Create)
+                Using stmDest As New FileStream(strTmpFile, FileMode.Create)
                     EncryptData(stmSrc, stmDest)
                 End Using
+
+                If strTmpFile <> strDest Then
+                    If File.Exists(strDest) = True Then File.Delete(strDest)
+                    File.Move(strTmpFile, strDest)
+                End If
             End Using
 
 
         Catch exAny As Exception
             Try
-                If File.Exists(strDest) = True Then File.Delete(strDest)
+                If File.Exists(strTmpFile) = True Then File.Delete(strTmpFile)
             Catch
                 'Continue error.
             End Try
@@ -247,6 +258,7 @@ Public Class AES256 : Implements IDisposable
         Dim bytBuffer(0 To intBufferSize - 1) As Byte
 
         'Set stream cryption
+        If m_ctCryptoTransform IsNot Nothing Then m_ctCryptoTransform.Dispose()
         m_ctCryptoTransform = Me.m_RijndaelManaged.CreateDecryptor(Me.m_bytKey, Me.m_bytIV)
         m_stmCrypto = New CryptoStream(stmDest, m_ctCryptoTransform, CryptoStreamMode.Write)
 
@@ -257,7 +269,7 @@ Public Class AES256 : Implements IDisposable
 
             m_stmCrypto.Write(bytBuffer, 0, intRead)
 
-            RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
+            If stmSrc.CanSeek Then RaiseEvent Progress(stmSrc.Position, stmSrc.Length)
         Loop While intRead <> 0
 
         m_stmCrypto.FlushFinalBlock()
@@ -401,8 +413,12 @@ Public Class AES256 : Implements IDisposable
 #Region " Decrypt: File: In Memory"
     Private Sub DecryptFileInMemory(strSrc As String, strDest As String)
         Dim bytBuffer(0 To 8191) As Byte
+        Dim strTmpFile As String = strDest
         'Set parameters
         Try
+            If strSrc.ToUpper = strDest.ToUpper Then
+                strTmpFile = strSrc & ".TMPFILE"
+            End If
 
             Dim intRead As Integer
             Using stmSrc As New MemoryStream
@@ -415,15 +431,20 @@ Public Class AES256 : Implements IDisposable
                 End Using
 
                 'Write out file from memory
-                Using stmDest As New FileStream(strDest, FileMode.Create)
+                Using stmDest As New FileStream(strTmpFile, FileMode.Create)
                     DecryptData(stmSrc, stmDest)
                 End Using
+
+                If strTmpFile <> strDest Then
+                    If File.Exists(strDest) = True Then File.Delete(strDest)
+                    File.Move(strTmpFile, strDest)
+                End If
             End Using
 
 
         Catch exAny As Exception
             Try
-                If File.Exists(strDest) = True Then File.Delete(strDest)
+                If File.Exists(strTmpFile) = True Then File.Delete(strTmpFile)
             Catch
                 'Continue error.
             End Try
@@ -439,6 +460,7 @@ Public Class AES256 : Implements IDisposable
         If Not Me._blnDisposedValue Then
 
             Try
+                If Me.m_RijndaelManaged IsNot Nothing Then Me.m_RijndaelManaged.Clear()
                 Me.m_RijndaelManaged = Nothing
             Catch
 
