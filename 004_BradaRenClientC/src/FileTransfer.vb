@@ -95,6 +95,7 @@ Public Class FileTransfer
             ' Each call gets a fresh non-signalled event. The instance fields hold one transfer's
             ' state, so one instance runs one transfer at a time.
             m_ManualResetEvent = New Threading.ManualResetEvent(False)
+            m_strResponse = Nothing
 
             Using AES = New Encryption.Legacy.AES256("<ENCRYPTION_KEY>")
 
@@ -134,7 +135,7 @@ Public Class FileTransfer
             ' Local exceptions should be trapped here
             strResponse = "ERR|" & ex.Message
             ' Releases any thread waiting on the event after a local failure.
-            m_ManualResetEvent.Set() ' Prevent the thread from hanging
+            If m_ManualResetEvent IsNot Nothing Then m_ManualResetEvent.Set() ' Prevent the thread from hanging
 
         End Try
 
@@ -218,6 +219,7 @@ Public Class FileTransfer
             ' A fresh non-signalled event, so this wait is released only by this download's
             ' handlers.
             m_ManualResetEvent = New Threading.ManualResetEvent(False)
+            m_strResponse = Nothing
 
             Using AES = New Encryption.Legacy.AES256("<ENCRYPTION_KEY>")
 
@@ -257,7 +259,7 @@ Public Class FileTransfer
 
             ' Local exceptions should be trapped here
             strResponse = "ERR|" & ex.Message
-            m_ManualResetEvent.Set() ' Prevent the thread from hanging
+            If m_ManualResetEvent IsNot Nothing Then m_ManualResetEvent.Set() ' Prevent the thread from hanging
 
         End Try
 
