@@ -12,6 +12,7 @@ Public Class FileUploadSizeSettings
     ''' Held in MB, as GetSizeIn shows.
     ''' </summary>
     Private Shared m_intX12Size As Integer
+    Private Shared m_intDataTransferSize As Integer
 
     Public Shared ReadOnly Property X12Size(SizeType As SizeTypes) As Integer
         Get
@@ -21,7 +22,7 @@ Public Class FileUploadSizeSettings
 
     Public Shared ReadOnly Property DataTransferSize(SizeType As SizeTypes) As Integer
         Get
-            Return GetSizeIn(m_intX12Size, SizeType)
+            Return GetSizeIn(m_intDataTransferSize, SizeType)
         End Get
     End Property
 
@@ -31,6 +32,7 @@ Public Class FileUploadSizeSettings
     Public Shared Sub GetSettings()
         Dim o = BradaRenClientC.GetFileUploadSizes()
         m_intX12Size = o.X12Size
+        m_intDataTransferSize = o.DataTransferSize
     End Sub
 
     Private Shared Function GetSizeIn(ByVal intSize As Integer, ByVal SizeType As SizeTypes) As Integer
