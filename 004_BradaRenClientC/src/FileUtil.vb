@@ -165,7 +165,7 @@ Public Class FileUtil
             End If
 
             Using isStorage As New LANTAVIA.Storage(LANTAVIA.Storage.StorageLocations.IsolatedStorage)
-                If Not isStorage.DirectoryExists(strDestination) Then isStorage.CreateDirectory(strDestination)
+                If Path.GetDirectoryName(strDestination) <> "" AndAlso Not isStorage.DirectoryExists(Path.GetDirectoryName(strDestination)) Then isStorage.CreateDirectory(Path.GetDirectoryName(strDestination))
 
                 ' A destination ending in "\" names a folder, so the source file name is added
                 ' to it.
@@ -179,7 +179,7 @@ Public Class FileUtil
                 ' The read throws, so a source that cannot be read stops the move before
                 ' anything is written.
                 GetFileData(strSource, strFileData, True)
-                If blnReplace AndAlso File.Exists(strDestination) Then
+                If blnReplace AndAlso isStorage.FileExists(strDestination) Then
                     Using sw As StreamWriter = isStorage.GetStreamWriter(strDestination, False)
                         sw.Write(strFileData)
                     End Using
@@ -219,7 +219,7 @@ Public Class FileUtil
             End If
 
             Using isStorage As New LANTAVIA.Storage(LANTAVIA.Storage.StorageLocations.IsolatedStorage)
-                If Not isStorage.DirectoryExists(strDestination) Then isStorage.CreateDirectory(strDestination)
+                If Not isStorage.DirectoryExists(Path.GetDirectoryName(strDestination)) Then isStorage.CreateDirectory(Path.GetDirectoryName(strDestination))
 
                 If Not isStorage.FileExists(strSource) Then
                     Throw New FileNotFoundException("File Not Found", strSource)
