@@ -17,13 +17,13 @@ Public Class MXConnectResponseReport702
         strData = strData.Replace(vbCrLf, "~")
         Dim ispt() As String = strData.Split("~"c)
 
-        temp = strData.Substring(0, 9)
+        temp = If(strData.Length >= 9, strData.Substring(0, 9), strData)
         If temp <> "ICSSW,APR" Then
             Throw New InvalidFileTypeException("File data does not contain a valid 702 response.")
         End If
 
         For Each line In ispt
-            If Not String.IsNullOrEmpty(line) AndAlso line.Substring(0, 4).ToUpper = "OUT|" Then
+            If Not String.IsNullOrEmpty(line) AndAlso line.ToUpper.StartsWith("OUT|", StringComparison.Ordinal) Then
                 Dim parts() As String = line.Split("|"c)
                 Dim apt As New MXConnectReponseReportItem702
                 apt.ChartNumber = CInt(Val(parts(9)))
