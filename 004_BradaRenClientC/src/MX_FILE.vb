@@ -355,6 +355,11 @@ Public Class MX_FILE
 
             strFileType = GetFileTypeFromISA(strData, strLines, intPtr, strSegDelim, intFileVersion)
         Else
+            If Trim(strData).ToUpper.StartsWith(FILE_TYPE_HL7_2XX) Then
+                strFileType = FILE_TYPE_HL7_2XX
+                Return strFileType
+            End If
+
             If strLines.Length > 1 Then
                 If strLines(0).ToUpper.StartsWith(FILE_TYPE_HL7_2XX) OrElse
                     strLines(1).ToUpper.StartsWith(FILE_TYPE_HL7_2XX) Then
@@ -364,7 +369,7 @@ Public Class MX_FILE
             End If
 
             'Yea, this could be shorter, but this way I can replace any punctuation I want.
-            If InStr(1, Trim(strData).ToUpper.Substring(0, 45), "TRANSACTION ACKNOWLEDGEMENT") > 0 Then
+            If InStr(1, Mid(Trim(strData).ToUpper, 1, 45), "TRANSACTION ACKNOWLEDGEMENT") > 0 Then
                 strFileType = FILE_TYPE_TRN
             ElseIf InStr(1, Trim(strData).ToUpper, "CLAIMS CONFIRMATION REPORT") > 0 Then
                 strFileType = FILE_TYPE_GEN
@@ -524,7 +529,7 @@ Public Class MX_FILE
                 reMatch = reEndCarrier.Match(sFileName)
                 If reMatch.Success Then
                     TryNameMatch = FileMatchType.EndCarrier
-                    strNumber = reMatch.Groups(2).ToString
+                    strNumber = reMatch.Groups(1).ToString
 
                     If IsNumeric(strNumber) Then
                         cliCarrier = GetCarrierFromCode(CInt(strNumber))
@@ -753,11 +758,11 @@ Public Class MX_FILE
                 ' at FullPath.
                 If (dDateTime > Date.Now) Or (dDateTime < Date.Now.AddYears(-3)) Then
                     fiInfo = New FileInfo(FullPath)
-                    DateTime = Format(fiInfo.LastWriteTime, "MM/dd/yyyy hh:mm:ss")
+                    DateTime = Format(fiInfo.LastWriteTime, "MM/dd/yyyy HH:mm:ss")
                 End If
             Else
                 fiInfo = New FileInfo(FullPath)
-                DateTime = Format(fiInfo.LastWriteTime, "MM/dd/yyyy hh:mm:ss")
+                DateTime = Format(fiInfo.LastWriteTime, "MM/dd/yyyy HH:mm:ss")
             End If
         End If
 
