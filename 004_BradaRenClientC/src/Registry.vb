@@ -35,13 +35,14 @@ Public Class Registry
         Try
             ' Opens the key with write access if it exists, otherwise creates every missing level
             ' of the path.
-            Dim rkRegistryKey As RegistryKey = CreateRegistryKey(rkRootKey, strPath)
-            If rkRegistryKey Is Nothing Then
-                Return False
-            End If
-            ' The value is always stored as a string (REG_SZ).
-            rkRegistryKey.SetValue(strName, strValue)
-            Return True
+            Using rkRegistryKey As RegistryKey = CreateRegistryKey(rkRootKey, strPath)
+                If rkRegistryKey Is Nothing Then
+                    Return False
+                End If
+                ' The value is always stored as a string (REG_SZ).
+                rkRegistryKey.SetValue(strName, strValue)
+                Return True
+            End Using
         Catch ex As Exception
             ' Any failure, including denied access, is reported only as False.
             Return False
@@ -60,14 +61,15 @@ Public Class Registry
     ''' <returns>returns the value of the given key otherwise nothing</returns>
     Public Shared Function GetValue(Of T)(ByVal rkRootKey As RootKeys, ByVal strPath As String, ByVal strName As String) As T
         Try
-            Dim rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, False)
-            If rkRegistryKey Is Nothing Then
-                Return Nothing
-            End If
-            ' DirectCast needs the stored object to be of type T. Example: a DWORD comes back as
-            ' Integer, so GetValue(Of String) on it throws and yields Nothing. For a value type, a
-            ' missing value gives the default, such as 0, which cannot be told from a stored 0.
-            Return DirectCast(rkRegistryKey.GetValue(strName, Nothing), T)
+            Using rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, False)
+                If rkRegistryKey Is Nothing Then
+                    Return Nothing
+                End If
+                ' DirectCast needs the stored object to be of type T. Example: a DWORD comes back as
+                ' Integer, so GetValue(Of String) on it throws and yields Nothing. For a value type, a
+                ' missing value gives the default, such as 0, which cannot be told from a stored 0.
+                Return DirectCast(rkRegistryKey.GetValue(strName, Nothing), T)
+            End Using
         Catch ex As Exception
             Return Nothing
         End Try
@@ -85,14 +87,15 @@ Public Class Registry
     Public Shared Function DeleteKey(ByVal rkRootKey As RootKeys, ByVal strPath As String, ByVal strName As String) As Boolean
         Try
             ' Write access is needed to delete a subkey.
-            Dim rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, True)
-            If rkRegistryKey Is Nothing Then
-                Return False
-            End If
-            ' DeleteSubKeyTree throws for a missing subkey, so a key that does not exist yields
-            ' False.
-            rkRegistryKey.DeleteSubKeyTree(strName)
-            Return True
+            Using rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, True)
+                If rkRegistryKey Is Nothing Then
+                    Return False
+                End If
+                ' DeleteSubKeyTree throws for a missing subkey, so a key that does not exist yields
+                ' False.
+                rkRegistryKey.DeleteSubKeyTree(strName)
+                Return True
+            End Using
         Catch ex As Exception
             Return False
         End Try
@@ -120,6 +123,8 @@ Public Class Registry
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If rkRegistryKey IsNot Nothing Then rkRegistryKey.Close()
         End Try
     End Function
 #End Region
@@ -132,8 +137,8 @@ Public Class Registry
     ''' <param name="strPath">the path to the key</param>
     ''' <returns>A list of sub key names</returns>
     Public Shared Function GetSubKeys(ByVal rkRootKey As RootKeys, ByVal strPath As String) As List(Of String)
-        ' The key is opened writable, so a key the user can only read yields Nothing.
-        Dim rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, True)
+        ' The key is opened read-only, since listing needs no write access.
+        Dim rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, False)
         Try
             Dim lstSubKeys As List(Of String) = Nothing
             If Not (rkRegistryKey Is Nothing) Then
@@ -145,6 +150,8 @@ Public Class Registry
             Return lstSubKeys
         Catch ex As Exception
             Return Nothing
+        Finally
+            If rkRegistryKey IsNot Nothing Then rkRegistryKey.Close()
         End Try
     End Function
 #End Region
@@ -159,12 +166,13 @@ Public Class Registry
     Public Shared Function GetSubValues(ByVal rkRootKey As RootKeys, ByVal strPath As String) As List(Of String)
         Try
             Dim lstSubValues As List(Of String) = Nothing
-            ' The key is opened writable, so a key the user can only read yields Nothing.
-            Dim rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, True)
-            If Not (rkRegistryKey Is Nothing) Then
-                lstSubValues = New List(Of String)
-                lstSubValues.AddRange(rkRegistryKey.GetValueNames())
-            End If
+            ' The key is opened read-only, since listing needs no write access.
+            Using rkRegistryKey As RegistryKey = GetRegistryKey(rkRootKey, strPath, False)
+                If Not (rkRegistryKey Is Nothing) Then
+                    lstSubValues = New List(Of String)
+                    lstSubValues.AddRange(rkRegistryKey.GetValueNames())
+                End If
+            End Using
             Return lstSubValues
         Catch ex As Exception
             Return Nothing
