@@ -2073,6 +2073,11 @@ Public Class Remittance835
                         ServiceInfoLine(ClaimInfo, serviceInfo)
                     Next
                     ApplyClaimLevelAdjustments(ClaimInfo)
+                    For nAmt As Integer = 0 To ClaimInfo.AMT_Count
+                        If ClaimInfo.AMT_01_AmountQualCode(nAmt) = "I" Then
+                            m_CurInterest += Val(ClaimInfo.AMT_02_MonetaryAmount(nAmt))
+                        End If
+                    Next
                     billedAmount += Val(ClaimInfo.CLP_03_MonetaryAmount_01)
                     ' Claim-level PR-1 amounts go to the deductible total and PR-2 amounts to
                     ' coinsurance. Claim-level amounts of every other group count as other
@@ -2129,8 +2134,6 @@ Public Class Remittance835
                     Next
                 Next
             Next
-            ' Adds the service-level deductible total gathered by the ServiceInfoLine runs.
-            totalDeductible += m_CurTotalDeduct
             With m_TransactionSets(nIndex).Summary
                 ' Each PLB adjustment identifier is a composite split on ISA16. The first part
                 ' prints as the code, the second under FCN and the third under HIC. The labels are
@@ -2204,6 +2207,7 @@ Public Class Remittance835
                     If .PLB_11_AdjustmentIdentifier_05(nCount) <> "" Then
                         nAutoIncrement += 1
                         Dim sTemp() As String = Split(.PLB_11_AdjustmentIdentifier_05(nCount), m_ControlSegments.ISA_16_ComponentElementSeparator)
+                        SumOtherAdjs &= "PROV ADJ CODE " & Format(nCount, "###") & ": " & sTemp(0).PadRight(8)
                         If sTemp.Length > 1 Then
                             SumOtherAdjs &= "FCN: " & sTemp(1).PadRight(25)
                         Else
@@ -2219,6 +2223,7 @@ Public Class Remittance835
                     If .PLB_13_AdjustmentIdentifier_06(nCount) <> "" Then
                         nAutoIncrement += 1
                         Dim sTemp() As String = Split(.PLB_13_AdjustmentIdentifier_06(nCount), m_ControlSegments.ISA_16_ComponentElementSeparator)
+                        SumOtherAdjs &= "PROV ADJ CODE " & Format(nCount, "###") & ": " & sTemp(0).PadRight(8)
                         If sTemp.Length > 1 Then
                             SumOtherAdjs &= "FCN: " & sTemp(1).PadRight(25)
                         Else
@@ -2260,6 +2265,9 @@ Public Class Remittance835
         sResult.AppendLine(ToCurrency(m_CurTotalAllowed).PadLeft(11))
 
         sResult.AppendLine("")
+
+        ' Adds the service-level deductible total gathered by the ServiceInfoLine runs.
+        totalDeductible += m_CurTotalDeduct
 
         ' Adds the service-level coinsurance to the claim-level PR-2 amounts.
         totalCoinsurance += m_CurTotalCoins
