@@ -86,7 +86,7 @@ Friend Class ZIPClient
                 objArchive.DefaultEncryptionPassword = strPass
                 objArchive.DefaultEncryptionMethod = EncryptionMethod.AES256
             End If
-            Dim objZippedFile As AbstractFile = New ZippedFile(objFileSzstemZippedFile, strZippedFile)
+            Dim objZippedFile As AbstractFile = objArchive.GetFile(strZippedFile)
             Try
                 objFileSystemFile.CopyTo(objZippedFile, True)
             Catch ex As System.Exception
