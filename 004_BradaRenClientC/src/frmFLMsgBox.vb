@@ -118,6 +118,9 @@ Public Class frmFLMsgBox
 
         'figure the height of our text
         Me.Label1.Height = CInt(objGraphics.MeasureString(strPrompt, objNormalFont, Me.Label1.Width).Height)
+        objGraphics.Dispose()
+        objNormalFont.Dispose()
+        objSmallFont.Dispose()
 
         ' The viewport is capped at 200 so that taller prompts scroll.
         Me.ScrollableControl1.Height = Math.Min(Me.Label1.Height, 200)
@@ -193,6 +196,7 @@ Public Class frmFLMsgBox
         ' Reset before showing so a choice from an earlier call is not returned. It stays 0 if the
         ' form closes without a click.
         m_intSelected = 0
+        m_blnCheckboxDontShowAgainResult = False
 
         'MAKE SURE WE HAVE AT LEAST ONE BUTTON
         Try
@@ -206,13 +210,14 @@ Public Class frmFLMsgBox
         End Try
 
         Try
-            Using frmMsgBox As New frmFLMsgBox(strPrompt, strTitle, strButtons, blnShowCheckboxDontShowAgain)
-                If blnModal = True Then
+            Dim frmMsgBox As New frmFLMsgBox(strPrompt, strTitle, strButtons, blnShowCheckboxDontShowAgain)
+            If blnModal = True Then
+                Using frmMsgBox
                     frmMsgBox.ShowDialog()
-                Else
-                    frmMsgBox.Show()
-                End If
-            End Using
+                End Using
+            Else
+                frmMsgBox.Show()
+            End If
 
         Catch ex As Exception
             m_intSelected = -1
@@ -223,7 +228,7 @@ Public Class frmFLMsgBox
 
     Protected Sub SelectionMade(Sender As Object, e As EventArgs)
         Try
-            ' Shared and never reset per call, so it keeps the last clicked value. It is read
+            ' Shared and reset at the start of each call, so it holds this box's clicked value. It is read
             ' after FLMsgBox returns.
             m_blnCheckboxDontShowAgainResult = Me.chkDontShow.Checked
             m_intSelected = CInt(DirectCast(Sender, Button).Tag)
