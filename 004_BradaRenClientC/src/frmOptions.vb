@@ -66,6 +66,7 @@ Public Class frmOptions
         ' The comparison is case-insensitive because both sides are upper-cased. A reports path
         ' under ALMEDOR.APP_PATH is rejected as well.
         If Trim(txtInbound.Text.ToUpper) = "C:\" _
+                       OrElse Trim(txtInbound.Text) = "\" _
                        OrElse Trim(txtInbound.Text.ToUpper).StartsWith("C:\WINDOWS\") _
                        OrElse Trim(txtInbound.Text.ToUpper).StartsWith("C:\WINNT\") _
                        OrElse Trim(txtInbound.Text.ToUpper).StartsWith(ALMEDOR.APP_PATH.ToUpper) _
@@ -77,6 +78,7 @@ Public Class frmOptions
         End If
 
         If Trim(txtOutbound.Text.ToUpper) = "C:\" _
+                       OrElse Trim(txtOutbound.Text) = "\" _
                        OrElse Trim(txtOutbound.Text.ToUpper).StartsWith("C:\WINDOWS\") _
                        OrElse Trim(txtOutbound.Text.ToUpper).StartsWith("C:\WINNT\") _
                        OrElse Trim(txtOutbound.Text.ToUpper).StartsWith(ALMEDOR.APP_PATH.ToUpper) _
@@ -92,7 +94,12 @@ Public Class frmOptions
         If Not Directory.Exists(Trim(txtOutbound.Text)) Then
             If frmFLMsgBox.FLMsgBox("The directory '" & Trim(txtOutbound.Text) & "' does not " _
             & "exist.  Do you want to create it now?", "Create Outbound Directory?", "&Yes|&No", True, False) = 1 Then
-                Directory.CreateDirectory(Trim(txtOutbound.Text))
+                Try
+                    Directory.CreateDirectory(Trim(txtOutbound.Text))
+                Catch ex As Exception
+                    frmFLMsgBox.FLMsgBox("The directory '" & Trim(txtOutbound.Text) & "' could not be created. " & ex.Message, "MedXpress", "OK", True, False)
+                    Exit Sub
+                End Try
             Else
                 Exit Sub
             End If
@@ -101,7 +108,12 @@ Public Class frmOptions
         If Not Directory.Exists(Trim(txtInbound.Text)) Then
             If frmFLMsgBox.FLMsgBox("The directory '" & Trim(txtInbound.Text) & "' does not " _
             & "exist.  Do you want to create it now?", "Create Outbound Directory?", "&Yes|&No", True, False) = 1 Then
-                Directory.CreateDirectory(Trim(txtInbound.Text))
+                Try
+                    Directory.CreateDirectory(Trim(txtInbound.Text))
+                Catch ex As Exception
+                    frmFLMsgBox.FLMsgBox("The directory '" & Trim(txtInbound.Text) & "' could not be created. " & ex.Message, "MedXpress", "OK", True, False)
+                    Exit Sub
+                End Try
             Else
                 Exit Sub
             End If
