@@ -84,6 +84,7 @@ Public Class frmPathDetail
 
             UpdateReportControlsList()
         Catch ex As Exception
+            frmFLMsgBox.FLMsgBox(ex.Message, "", "OK", True, False)
 
         End Try
     End Sub
@@ -270,14 +271,14 @@ Public Class frmPathDetail
 
             If iIndex = 0 Then
                 strPartialFilter = cpiExisting.Filter.Substring(iIndex + 1)
-                If strPartialFilter.ToUpper = cpiNew.Path.ToUpper.Substring(cpiNew.Path.Length - strPartialFilter.Length) Then
+                If cpiNew.Filter.ToUpper.EndsWith(strPartialFilter.ToUpper) Then
                     frmFLMsgBox.FLMsgBox(String.Format("You have a conflicting path. {0}{1}{0}{2}", vbNewLine, cpiExisting.Path, cpiExisting.Filter), "Conflicting Claims Path", "OK", True, False)
                     Return False
                 End If
             End If
             If iIndex = cpiExisting.Filter.Length - 1 Then
                 strPartialFilter = cpiExisting.Filter.Substring(0, iIndex)
-                If strPartialFilter.ToUpper = cpiNew.Path.ToUpper.Substring(0, strPartialFilter.Length) Then
+                If cpiNew.Filter.ToUpper.StartsWith(strPartialFilter.ToUpper) Then
                     frmFLMsgBox.FLMsgBox(String.Format("You have a conflicting path. {0}{1}{0}{2}", vbNewLine, cpiExisting.Path, cpiExisting.Filter), "Conflicting Claims Path", "OK", True, False)
                     Return False
                 End If
@@ -287,14 +288,14 @@ Public Class frmPathDetail
 
             If iIndex = 0 Then
                 strPartialFilter = cpiNew.Filter.Substring(iIndex + 1)
-                If strPartialFilter.ToUpper = cpiExisting.Path.ToUpper.Substring(cpiNew.Path.Length - strPartialFilter.Length) Then
+                If cpiExisting.Filter.ToUpper.EndsWith(strPartialFilter.ToUpper) Then
                     frmFLMsgBox.FLMsgBox(String.Format("You have a conflicting path. {0}{1}{0}{2}", vbNewLine, cpiExisting.Path, cpiExisting.Filter), "Conflicting Claims Path", "OK", True, False)
                     Return False
                 End If
             End If
             If iIndex = cpiNew.Filter.Length - 1 Then
                 strPartialFilter = cpiNew.Filter.Substring(0, iIndex)
-                If strPartialFilter.ToUpper = cpiExisting.Path.ToUpper.Substring(0, strPartialFilter.Length) Then
+                If cpiExisting.Filter.ToUpper.StartsWith(strPartialFilter.ToUpper) Then
                     frmFLMsgBox.FLMsgBox(String.Format("You have a conflicting path. {0}{1}{0}{2}", vbNewLine, cpiExisting.Path, cpiExisting.Filter), "Conflicting Claims Path", "OK", True, False)
                     Return False
                 End If
@@ -413,7 +414,12 @@ Public Class frmPathDetail
         thrd.SetApartmentState(Threading.ApartmentState.STA)
         thrd.Start(ts)
         thrd.Join()
-        If (DirectCast(ts.Value, StringBuilder).Length > 0) Then
+        If (DirectCast(ts.Value, StringBuilder).Length > 0) AndAlso ValidateClaimsPath(ts.Value.ToString()) Then
+            For Each cpiOther As ClaimsPathItem In ALMEDOR.g_psPathSettings.ClaimPaths
+                If cpiOther IsNot cpi AndAlso Not CompareClaimsPaths(cpiOther, New ClaimsPathItem(ts.Value.ToString(), cpi.Filter)) Then
+                    Exit Sub
+                End If
+            Next
             ' Changes the item in place inside ClaimPaths, then rebuilds the rows so the label
             ' shows the new path.
             cpi.Path = ts.Value.ToString()
@@ -691,7 +697,7 @@ Public Class frmPathDetail
         thrd.SetApartmentState(Threading.ApartmentState.STA)
         thrd.Start(ts)
         thrd.Join()
-        If (CType(ts.Value, StringBuilder).Length > 0) Then
+        If (CType(ts.Value, StringBuilder).Length > 0) AndAlso ValidateReportsPath(ts.Value.ToString()) Then
 
             rpi.Path = ts.Value.ToString()
 
