@@ -229,6 +229,10 @@ Public Class frmPreviewReport
         frmSelect.CancelButton = cmdCancel
         frmSelect.ShowDialog()
         ShowSelectDialog = m_claimSelectResult
+        Dim fntGrid As Font = dgvClaims.Font
+        Me.RemoveOwnedForm(frmSelect)
+        frmSelect.Dispose()
+        fntGrid.Dispose()
 
     End Function
 
@@ -245,12 +249,11 @@ Public Class frmPreviewReport
             blnProcessAsX12 = True
         End If
 
-        ' The first 15 characters are kept as a prefix, and then the first character is dropped
-        ' whether the form feed or the "H99RAR0" test matched. Because Or evaluates both sides,
-        ' text shorter than 15 characters throws ArgumentOutOfRangeException here.
-        If (strText.Substring(0, 1) = vbFormFeed) Or (strText.Substring(0, 15).Contains("H99RAR0")) Then
+        ' At most the first 15 characters are kept as a prefix, and then the first character is
+        ' dropped whether the form feed or the "H99RAR0" test matched.
+        If (strText.Substring(0, 1) = vbFormFeed) Or (strText.Substring(0, Math.Min(15, strText.Length)).Contains("H99RAR0")) Then
             ' Skip first character in file if formfeed
-            strPrefix = strText.Substring(0, 15)
+            strPrefix = strText.Substring(0, Math.Min(15, strText.Length))
             blnProcessAsX12 = True
             strText = strText.Substring(1)
         End If
