@@ -159,9 +159,12 @@ Public Class frmReports
         Dim lstFiles As New List(Of String)
 
         If Not ALMEDOR.Settings.UseAdvancedFolderSettings Then
-            ' Only the advanced path has per-folder error handling; a failure reading ReportsPath
-            ' is not caught here.
-            lstFiles.AddRange(Directory.GetFiles(ALMEDOR.Settings.ReportsPath, "*", SearchOption.TopDirectoryOnly))
+            ' A failure reading ReportsPath leaves the list empty, as an unreadable folder drops
+            ' only its own files on the advanced path.
+            Try
+                lstFiles.AddRange(Directory.GetFiles(ALMEDOR.Settings.ReportsPath, "*", SearchOption.TopDirectoryOnly))
+            Catch ex As Exception
+            End Try
         Else
             With ALMEDOR.g_psPathSettings
                 'Each group of everything else first, then default paths for those
@@ -371,6 +374,11 @@ Public Class frmReports
             Me.btnViewItem.Enabled = False
             Me.lstClaims.Items.Clear()
             Me.lstClaims.Items.Add("This file must be split.")
+        ElseIf sFDRes.ParseResult = Remittance835.ParseEOBResult.Error Then
+            Me.btnViewEntire.Enabled = False
+            Me.btnViewItem.Enabled = False
+            Me.lblSelected.Text = ""
+            Me.lblClaimsLabel.Text = ""
         End If
         Me.lstAvailableFiles.ContextMenuStrip = Me.cmnFiles
     End Sub
@@ -388,7 +396,7 @@ Public Class frmReports
         intItem += Me.lstClaims.TopIndex
 
 
-        If intItem >= 0 And intItem < Me.lstClaims.Items.Count - 1 Then
+        If intItem >= 0 And intItem < Me.lstClaims.Items.Count Then
             If Me.lstClaims.Items(intItem).ToString.EndsWith("+") Then
                 ' A tip is set only when none is showing, so moving over the same kind of row does
                 ' not set it again on every mouse move.
@@ -435,6 +443,9 @@ Public Class frmReports
                 End If
                 Return sFDRes
             Catch ex As Exception
+                Me.lstClaims.Items.Clear()
+                Me.lstClaims.Items.Add("Error Reading 835 File: " & ex.Message)
+                sFDRes.Remit = Nothing
                 Return sFDRes
             End Try
         Else
