@@ -17,6 +17,8 @@ Public Class Registry
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Gets a given String from the Windows Registry
@@ -29,6 +31,8 @@ Public Class Registry
             Return Reg.GetValue(strName, "").ToString
         Catch ex As Exception
             Return Nothing
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Removes a Registry Key and all subkeys
@@ -42,6 +46,8 @@ Public Class Registry
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Removes a value from the registry
@@ -55,11 +61,13 @@ Public Class Registry
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Gets the SubKeys under a given string
     Public Shared Function GetSubKeys(rType As RegistryLocations, strPath As String) As List(Of String)
-        Dim Reg As Microsoft.Win32.RegistryKey = GetRegistryKey(rType, strPath, True)
+        Dim Reg As Microsoft.Win32.RegistryKey = GetRegistryKey(rType, strPath, False)
         Dim SubKeys As New List(Of String)
         Try
             ' Nothing means the key could not be opened. An existing key with no subkeys gives an
@@ -69,11 +77,13 @@ Public Class Registry
             Return SubKeys
         Catch ex As Exception
             Return Nothing
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Gets the Values under a given string
     Public Shared Function GetSubValues(rType As RegistryLocations, strPath As String) As List(Of String)
-        Dim Reg As Microsoft.Win32.RegistryKey = GetRegistryKey(rType, strPath, True)
+        Dim Reg As Microsoft.Win32.RegistryKey = GetRegistryKey(rType, strPath, False)
         Dim Values As New List(Of String)
         Try
             If Reg Is Nothing Then Return Nothing
@@ -81,6 +91,8 @@ Public Class Registry
             Return Values
         Catch ex As Exception
             Return Nothing
+        Finally
+            If Reg IsNot Nothing Then Reg.Close()
         End Try
     End Function
     'PURPOSE: Gets a given Key from the Windows Registry
