@@ -310,7 +310,8 @@ Public Class Util
 
 	Public Shared Function BrowseForFolder(frm As IWin32Window, Optional strDescription As String = "Browse for Folder") As String
 		' Prompt the user to select a folder
-		With New FolderBrowserDialog()
+		Using dlg As New FolderBrowserDialog()
+		With dlg
 			.ShowNewFolderButton = True
 			.Description = strDescription
 			' The dialog result is not checked. A cancelled dialog returns whatever SelectedPath
@@ -319,5 +320,6 @@ Public Class Util
 
 			Return .SelectedPath
 		End With
+		End Using
 	End Function
 End Class
