@@ -32,5 +32,6 @@ Public Class frmUnpacking
                                                                          Color.White, Color.DodgerBlue, 90.0F)
 
         e.Graphics.FillRectangle(objBrush, objRect)
+        objBrush.Dispose()
     End Sub
 End Class
