@@ -109,7 +109,8 @@ Public Class DownloadFile
         m_lstBlocks.Clear()
 
         'Reset the file info
-        If (blnCreateNewFileInfo) Then m_FileInfo = New FileInfo()
+        If (blnCreateNewFileInfo) Then m_FileInfo = New FileInfo() Else m_FileInfo.State = FileInfo.FileStates.Transferring
+        m_intCurrentSession = m_FileInfo.FailedAttempts
 
         RaiseProgress(New ProgressEventArgs(0))
 
@@ -166,7 +167,7 @@ Public Class DownloadFile
                 CreateBlankBlockInfoList()
 
                 'Start downloading
-                For intStartBlock As Integer = 0 To Math.Min(m_intMaxConnectionCount, m_FileInfo.BlockCount)
+                For intStartBlock As Integer = 0 To Math.Min(m_intMaxConnectionCount - 1, m_FileInfo.BlockCount)
                     ' The block is moved from Waiting to Transfering before its request is
                     ' sent.
                     Dim thisBlock As BlockInfo = BlockInfo.FindFirstBlockWithStateAndSet(m_lstBlocks, BlockInfo.States.Waiting, BlockInfo.States.Transfering)
@@ -278,6 +279,7 @@ Public Class DownloadFile
 
                         'Set the block as complete
                         Dim blnBlocksComplete As Boolean
+                        Dim blnFinishedHere As Boolean = False
                         ' Progress and completeness are read under the same lock as this state
                         ' change, so they include this block.
                         SyncLock m_lstBlocks
@@ -295,8 +297,11 @@ Public Class DownloadFile
                             ' This uses the same lock as AddToStream. The hash check seeks the
                             ' stream, and a concurrent write would move its position.
                             SyncLock m_stmTransfer
-                                If m_FileInfo.IsFileComplete(m_stmTransfer) Then
+                                If m_FileInfo.State = FileInfo.FileStates.Finished Then
+                                    ' Another completion already finished the file.
+                                ElseIf m_FileInfo.IsFileComplete(m_stmTransfer) Then
                                     m_FileInfo.State = FileInfo.FileStates.Finished
+                                    blnFinishedHere = True
                                 Else
                                     m_FileInfo.State = FileInfo.FileStates.Failed
                                 End If
@@ -325,7 +330,7 @@ Public Class DownloadFile
                                 DownloadBlock(thisBlock.Number)
                             End If
 
-                        ElseIf (m_FileInfo.State = FileInfo.FileStates.Finished) Then
+                        ElseIf (m_FileInfo.State = FileInfo.FileStates.Finished) AndAlso blnFinishedHere Then
 
                             'Complete - close the file
                             m_stmTransfer.Flush()

@@ -66,6 +66,7 @@ Public Class UploadFile
         m_lstBlocks.Clear()
 
         If (blnCreateNewFileInfo) Then m_FileInfo = New FileInfo()
+        m_intCurrentSession = m_FileInfo.FailedAttempts
 
         ' BlockCount is the index of the last block, as DownloadFile reads it: blocks run 0 through
         ' BlockCount. Example: 20000 bytes in blocks of 8192 give blocks 0, 1 and 2.
@@ -103,7 +104,7 @@ Public Class UploadFile
                 CreateBlankBlockInfoList()
 
                 'Start uploading
-                For intStartBlock As Integer = 0 To Math.Min(m_intMaxConnectionCount, m_FileInfo.BlockCount)
+                For intStartBlock As Integer = 0 To Math.Min(m_intMaxConnectionCount - 1, m_FileInfo.BlockCount)
                     Dim thisBlock As BlockInfo = BlockInfo.FindFirstBlockWithStateAndSet(m_lstBlocks, BlockInfo.States.Waiting, BlockInfo.States.Transfering)
                     If Not (thisBlock Is Nothing) Then SendBlock(thisBlock.Number)
                 Next
