@@ -422,9 +422,9 @@ Friend Class FileTransfer
     Public Sub GetFileInfoAsync(guiFileID As Guid, intBlockSize As Integer, intBlockCount As Integer, lngFileSize As Long, strSSH As String, strException As String, ByVal userState As Object)
         Select Case m_WebService
             Case WebServiceNames.MR_SID_1, WebServiceNames.MX_UID_2
-                m_webMX.GetFileInfoAsync(guiFileID, intBlockSize, intBlockCount, lngFileSize, strSSH, strException, Nothing)
+                m_webMX.GetFileInfoAsync(guiFileID, intBlockSize, intBlockCount, lngFileSize, strSSH, strException, userState)
             Case WebServiceNames.US_UID_2
-                m_webUS.GetFileInfoAsync(guiFileID, intBlockSize, intBlockCount, lngFileSize, strSSH, strException, Nothing)
+                m_webUS.GetFileInfoAsync(guiFileID, intBlockSize, intBlockCount, lngFileSize, strSSH, strException, userState)
             Case Else
                 Throw New NotImplementedException
         End Select
