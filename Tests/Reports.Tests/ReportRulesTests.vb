@@ -59,6 +59,15 @@ Public Class ReportRulesTests
     End Sub
 
     <Fact>
+    Public Sub An835sPatientResponsibilityIsItsCLP05Once()
+        ReportsFolder()
+        Remittance835.SetCodeSource(New CodeSource835)
+        ' The first claim's CLP05 20.00 already holds its service line's PR-1 20.00.
+        Dim remit As New Remittance835(File.ReadAllText(DataFile("remit.835")))
+        Assert.Contains("PT RESP 20.00 CLAIM TOTALS", Flat(remit(0)))
+    End Sub
+
+    <Fact>
     Public Sub PrintCurrentPageOfATextReportPrintsThatPageAlone()
         ' Three pages: page 2 alone, then page 1 alone, then all; the preview keeps its three pages.
         Dim strText As String = String.Join(vbCrLf, {"RECEIPT REPORT"}.Concat(Enumerable.Range(1, 240).Select(Function(i) "LINE " & i.ToString("000"))))
