@@ -68,6 +68,14 @@ Public Class ReportRulesTests
     End Sub
 
     <Fact>
+    Public Sub An835sTotalInterestSumsItsClaimsInterest()
+        ReportsFolder()
+        Remittance835.SetCodeSource(New CodeSource835)
+        Dim remit As New Remittance835(File.ReadAllText(DataFile("remit.835")).Replace("DTM*233*20230110~", "DTM*233*20230110~AMT*I*2.5~"))
+        Assert.Contains("TOTAL INTEREST AMOUNT : 2.50", Flat(remit.GetSummary()))
+    End Sub
+
+    <Fact>
     Public Sub PrintCurrentPageOfATextReportPrintsThatPageAlone()
         ' Three pages: page 2 alone, then page 1 alone, then all; the preview keeps its three pages.
         Dim strText As String = String.Join(vbCrLf, {"RECEIPT REPORT"}.Concat(Enumerable.Range(1, 240).Select(Function(i) "LINE " & i.ToString("000"))))
