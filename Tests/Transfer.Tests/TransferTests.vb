@@ -92,6 +92,18 @@ Public Class TransferTests
         Assert.Equal("false", V2("ConfirmUpload", "encUser", Enc(ACCOUNT), "encSerial", Enc(SERIAL), "guid", g.ToString()).Value)
     End Sub
 
+    <Fact>
+    Public Sub BlockKeyOfAnAccentedAccountEncryptsAndDecrypts()
+        ' Padded to 32 characters, the key of account and serial is more than 32 bytes of UTF-8.
+        Dim bytData As Byte() = Text.Encoding.ASCII.GetBytes("CLM*00001*100.00***11:B:1*Y*A*Y*Y~")
+        Dim bytEncrypted As Byte() = Nothing, bytDecrypted As Byte() = Nothing
+        Using aes As New AES256("CLINIQUEÉTÉ" & SERIAL)
+            aes.EncryptData(bytData, bytEncrypted)
+            aes.DecryptData(bytEncrypted, bytDecrypted)
+        End Using
+        Assert.Equal(bytData, bytDecrypted)
+    End Sub
+
     ''' <summary>
     ''' Starts the transfer on its own thread, as 004 does, and waits for its end: Nothing when it
     ''' completed, else its error.
