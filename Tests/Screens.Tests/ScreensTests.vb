@@ -204,6 +204,27 @@ Public Class ScreensTests
         Assert.Contains("does not exist", lstPrompts.Single())
     End Sub
 
+    <Fact>
+    Public Sub AClaimsPathWhoseFilterOverlapsAnotherInTheSameFolderIsRefused()
+        Dim strClaims2 As String = Folder("claims2")
+        ALMEDOR.g_SubmitterList = New List(Of SubmitterItem)
+        Using frm As New frmPathDetail()
+            frm.Show()
+            ALMEDOR.g_psPathSettings.ClaimPaths.Add(New ClaimsPathItem(strClaims2, "*.x12"))
+            Dim intCount As Integer = ALMEDOR.g_psPathSettings.ClaimPaths.Count
+            ' "b.x12" is also matched by "*.x12" in that folder.
+            frm.lblOutbound.Text = strClaims2
+            frm.txtFileNameFilter.Text = "b.x12"
+            Dim lstPrompts As New List(Of String)
+            Answer(1, lstPrompts)
+            frm.btnAddToOutbound.PerformClick()
+            ' Where the add showed no box, this one takes the answer, so no later test gets it.
+            If lstPrompts.Count = 0 Then BradaRen.ClientC.frmFLMsgBox.FLMsgBox("No conflict shown")
+            Assert.Contains("You have a conflicting path.", lstPrompts.Single())
+            Assert.Equal(intCount, ALMEDOR.g_psPathSettings.ClaimPaths.Count)
+        End Using
+    End Sub
+
 #End Region
 
 #Region "C10 purge settings"
