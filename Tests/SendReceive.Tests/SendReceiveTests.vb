@@ -160,6 +160,14 @@ Public Class SendReceiveTests
     End Sub
 
     <Fact>
+    Public Sub TheDataTransferLimitIsTheServersOwnNotTheX12One()
+        File.WriteAllText(Path.Combine(m_strAccount, "account.txt"), "Serial=" & SERIAL & vbLf & "X12Size=10" & vbLf & "DataTransferSize=2" & vbLf)
+        FileUploadSizeSettings.GetSettings()
+        Assert.Equal(10, FileUploadSizeSettings.X12Size(FileUploadSizeSettings.SizeTypes.MB))
+        Assert.Equal(2, FileUploadSizeSettings.DataTransferSize(FileUploadSizeSettings.SizeTypes.MB))
+    End Sub
+
+    <Fact>
     Public Sub ReportNamesFollowTheNamingOptionsAndOtherAccountsAreNotWritten()
         ' Keep the original name (the default), or carrier code and the header's type and
         ' time stamp before the stored name, or the carrier code alone before or after it.
