@@ -27,7 +27,9 @@ done
 kill $xvfb
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
-p = f = 0
+p = 0
+# A test project that wrote no result (it hung twice, or did not start) counts as one failure.
+f = len(glob.glob('Tests/*/bin/Release/net48/*.Tests.dll')) - len(glob.glob('TestResults/*.xml'))
 for x in glob.glob('TestResults/*.xml'):
     for a in ET.parse(x).getroot().iter('assembly'):
         p += int(a.get('passed', 0)); f += int(a.get('failed', 0)) + int(a.get('errors', 0))
