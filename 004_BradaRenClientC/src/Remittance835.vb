@@ -1703,20 +1703,20 @@ Public Class Remittance835
         ServiceInfoLine = sResult.ToString
     End Function
     ''' <summary>
-    ''' PT RESP is CLP05 plus the PR amounts gathered from the claim's service lines; CLP05 40.00
-    ''' with service PR amounts 10.00 and 5.00 prints 55.00. The totals follow the title columns: 7
-    ''' + 10 + 26 + 14 = 57, where BILLED ends on a service line, then 11, 8, 9, 18 and 11 end at
-    ''' column 114. Must run after ServiceInfoLine for every service of the claim and after
-    ''' ApplyClaimLevelAdjustments.
+    ''' PT RESP is CLP05, which already holds the PR amounts of the claim and its service lines; the
+    ''' PR amounts gathered from the service lines print only when CLP05 is blank. The totals follow
+    ''' the title columns: 7 + 10 + 26 + 14 = 57, where BILLED ends on a service line, then 11, 8, 9,
+    ''' 18 and 11 end at column 114. Must run after ServiceInfoLine for every service of the claim
+    ''' and after ApplyClaimLevelAdjustments.
     ''' </summary>
     Private Function PatientRespLine(ByRef CurClaimInfo As ClaimPaymentInfo835) As String
         Dim sResult As New System.Text.StringBuilder
 
         sResult.Append("PT RESP")
-        If Val((CurClaimInfo.CLP_05_MonetaryAmount_03)) + m_patientResp = 0 Then
-            sResult.Append("0.00".PadLeft(10))
+        If CurClaimInfo.CLP_05_MonetaryAmount_03 <> "" Then
+            sResult.Append(ToCurrency(CurClaimInfo.CLP_05_MonetaryAmount_03).PadLeft(10))    'patient responsiblilty.
         Else
-            sResult.Append(ToCurrency(CurClaimInfo.CLP_05_MonetaryAmount_03, m_patientResp).PadLeft(10))    'patient responsiblilty.
+            sResult.Append(ToCurrency(m_patientResp).PadLeft(10))
         End If
 
 
@@ -2073,6 +2073,11 @@ Public Class Remittance835
                         ServiceInfoLine(ClaimInfo, serviceInfo)
                     Next
                     ApplyClaimLevelAdjustments(ClaimInfo)
+                    For nAmt As Integer = 0 To ClaimInfo.AMT_Count
+                        If ClaimInfo.AMT_01_AmountQualCode(nAmt) = "I" Then
+                            m_CurInterest += Val(ClaimInfo.AMT_02_MonetaryAmount(nAmt))
+                        End If
+                    Next
                     billedAmount += Val(ClaimInfo.CLP_03_MonetaryAmount_01)
                     ' Claim-level PR-1 amounts go to the deductible total and PR-2 amounts to
                     ' coinsurance. Claim-level amounts of every other group count as other
@@ -2129,8 +2134,6 @@ Public Class Remittance835
                     Next
                 Next
             Next
-            ' Adds the service-level deductible total gathered by the ServiceInfoLine runs.
-            totalDeductible += m_CurTotalDeduct
             With m_TransactionSets(nIndex).Summary
                 ' Each PLB adjustment identifier is a composite split on ISA16. The first part
                 ' prints as the code, the second under FCN and the third under HIC. The labels are
@@ -2204,6 +2207,7 @@ Public Class Remittance835
                     If .PLB_11_AdjustmentIdentifier_05(nCount) <> "" Then
                         nAutoIncrement += 1
                         Dim sTemp() As String = Split(.PLB_11_AdjustmentIdentifier_05(nCount), m_ControlSegments.ISA_16_ComponentElementSeparator)
+                        SumOtherAdjs &= "PROV ADJ CODE " & Format(nCount, "###") & ": " & sTemp(0).PadRight(8)
                         If sTemp.Length > 1 Then
                             SumOtherAdjs &= "FCN: " & sTemp(1).PadRight(25)
                         Else
@@ -2219,6 +2223,7 @@ Public Class Remittance835
                     If .PLB_13_AdjustmentIdentifier_06(nCount) <> "" Then
                         nAutoIncrement += 1
                         Dim sTemp() As String = Split(.PLB_13_AdjustmentIdentifier_06(nCount), m_ControlSegments.ISA_16_ComponentElementSeparator)
+                        SumOtherAdjs &= "PROV ADJ CODE " & Format(nCount, "###") & ": " & sTemp(0).PadRight(8)
                         If sTemp.Length > 1 Then
                             SumOtherAdjs &= "FCN: " & sTemp(1).PadRight(25)
                         Else
@@ -2260,6 +2265,9 @@ Public Class Remittance835
         sResult.AppendLine(ToCurrency(m_CurTotalAllowed).PadLeft(11))
 
         sResult.AppendLine("")
+
+        ' Adds the service-level deductible total gathered by the ServiceInfoLine runs.
+        totalDeductible += m_CurTotalDeduct
 
         ' Adds the service-level coinsurance to the claim-level PR-2 amounts.
         totalCoinsurance += m_CurTotalCoins
