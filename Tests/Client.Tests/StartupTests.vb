@@ -38,7 +38,7 @@ Public Class StandInFixture
     End Sub
 End Class
 
-' C1-C3: first run, start-up checks and account choice against the stand-in.
+' First run, start-up checks and account choice against the stand-in.
 Public Class StartupTests
     Implements IClassFixture(Of StandInFixture)
 

@@ -3,7 +3,7 @@ Imports BradaRen.ClientC
 Imports LANTAVIA
 Imports Xunit
 
-' L2: 003 Storage as the client uses it (the account folders in the store the client names Shared).
+' 003 Storage as the client uses it (the account folders in the store the client names Shared).
 Public Class StorageTests
 
     <Fact>

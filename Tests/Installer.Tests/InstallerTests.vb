@@ -1,7 +1,7 @@
 Imports WelbeRo
 Imports Xunit
 
-' I1-I3: the installer's unpack, install, uninstall and log, through its own classes.
+' The installer's unpack, install, uninstall and log, through its own classes.
 Public Class InstallerTests
     Private Shared ReadOnly m_strRoot As String = Util.APPPath & "Installer.Tests\"
 

@@ -2,7 +2,7 @@ Imports BradaRen.ClientC.Common.Core
 Imports BradaRen.Controls
 Imports Xunit
 
-' L3: the 002 controls as the client's forms use them.
+' The 002 controls as the client's forms use them.
 Public Class ControlsTests
 
     Private Shared Function NewPanel(intPartnerID As Integer, intStatus As Integer, blnEnabled As Boolean, Optional intCarrierType As Integer = 0) As SellaRix

@@ -1,7 +1,7 @@
 Imports System.Drawing.Printing
 Imports Xunit
 
-' L4: the 001 PrintPreview control as frmPreviewReport uses it: delegates set, PrintPreview(),
+' The 001 PrintPreview control as frmPreviewReport uses it: delegates set, PrintPreview(),
 ' then zoom, 1/2/4 pages, page navigation and printing after the preview.
 Public Class PrintPreviewTests
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports BradaRen.ClientC
 Imports Xunit
 
-' C15 and C16: the report list and each report kind previewed in the 001 viewer and printed to
+' The report list and each report kind previewed in the 001 viewer and printed to
 ' the CUPS-PDF stand-in, as "View/Print My Reports" opens them.
 Public Class ReportJobsTests
 

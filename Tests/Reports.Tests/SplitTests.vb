@@ -2,7 +2,7 @@ Imports System.IO
 Imports BradaRen.ClientC
 Imports Xunit
 
-' C15: an 835 holding two checks is split into one file per check when the list meets it.
+' An 835 holding two checks is split into one file per check when the list meets it.
 Public Class SplitTests
 
     <Fact>

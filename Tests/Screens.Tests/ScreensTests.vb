@@ -6,7 +6,7 @@ Imports BradaRen.ClientC.Common.Core
 Imports BradaRen.Controls
 Imports Xunit
 
-' C8-C14, C17-C19: the settings, account and help screens through the code their buttons run,
+' The settings, account and help screens through the code their buttons run,
 ' with the stand-in server reached through the client's proxy setting. Message boxes and modal
 ' dialogs are answered by a timer, as a user would answer them.
 Public Class ScreensTests
@@ -112,7 +112,7 @@ Public Class ScreensTests
         Return New AccountSettings(ACCOUNT)
     End Function
 
-#Region "C8 account settings"
+#Region "Account settings"
 
     <Fact>
     Public Sub AccountSettingsAreCheckedSavedPerAccountAndUsed()
@@ -164,7 +164,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C9 advanced folder settings"
+#Region "Advanced folder settings"
 
     <Fact>
     Public Sub AdvancedFolderSettingsAreSavedInPathSettingsAndUsedBySendingAndReceiving()
@@ -227,7 +227,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C10 purge settings"
+#Region "Purge settings"
 
     <Fact>
     Public Sub PurgeSettingsAreSavedAndOldFilesFollowTheDays()
@@ -280,7 +280,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C11 connection settings"
+#Region "Connection settings"
 
     <Fact>
     Public Sub ConnectionSettingsAreSavedAndMakeTheProxyOfTheWebCalls()
@@ -305,7 +305,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C12 MCE submitter options"
+#Region "MCE submitter options"
 
     <Fact>
     Public Sub McePairsAreKeptInTheSettings()
@@ -341,7 +341,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C13 submitter passwords"
+#Region "Submitter passwords"
 
     <Fact>
     Public Sub ActiveSubmittersAreShownAndAFailedPasswordIsResetAtTheServer()
@@ -413,7 +413,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C14 account management"
+#Region "Account management"
 
     <Fact>
     Public Sub AccountsAreAddedThroughTheWizardRemovedAfterTheSerialAndTheDefaultIsUsed()
@@ -467,7 +467,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C17 standby in the tray"
+#Region "Standby in the tray"
 
     <Fact>
     Public Sub StandbyClosesToTheTrayAndStartsTheCheckTimer()
@@ -491,7 +491,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C18 single instance"
+#Region "Single instance"
 
     <Fact>
     Public Sub ASecondCopyFindsTheFirstAndTellsItToShowItself()
@@ -520,7 +520,7 @@ Public Class ScreensTests
 
 #End Region
 
-#Region "C19 help and notices"
+#Region "Help and notices"
 
     <Fact>
     Public Sub CheckForUpdatesOffersANewerVersionNamedByTheServer()

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports BradaRen.ClientC
 Imports Xunit
 
-' C4-C7: claim files sent and reports received through MedXPressClientC, as the main window's
+' Claim files sent and reports received through MedXPressClientC, as the main window's
 ' buttons and the silent start run them, against the stand-in server (stubs/StandIn) with one
 ' carrier (code 7, payer RECEIVERID) and the submitters SUB123 (active) and SUB456 (inactive).
 ' The stand-in listens on port 80, where GlobalSettings.DebugFlag points the services and the

@@ -5,7 +5,7 @@ Imports WSFileTransfer
 Imports WSFileTransfer.Encryption.Legacy
 Imports Xunit
 
-' L1: 006's UploadFile and DownloadFile against the stand-in server, with tickets got from its
+' 006's UploadFile and DownloadFile against the stand-in server, with tickets got from its
 ' MedXpressV2 service as 004 FileTransfer gets them, through the client's proxy form.
 Public Class TransferTests
     Implements IDisposable
