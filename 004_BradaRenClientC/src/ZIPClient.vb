@@ -76,11 +76,11 @@ Friend Class ZIPClient
             If Initialized = False Then
                 Initialize()
             End If
-            Dim objFileSzstemZippedFile As AbstractFile
+            Dim objFileSystemZipFile As AbstractFile
             Dim objFileSystemFile As New Xceed.FileSystem.DiskFile(strFile)
-            objFileSzstemZippedFile = New Xceed.FileSystem.DiskFile(strZipFile)
+            objFileSystemZipFile = New Xceed.FileSystem.DiskFile(strZipFile)
 
-            Dim objArchive As New Xceed.Zip.ZipArchive(objFileSzstemZippedFile)
+            Dim objArchive As New Xceed.Zip.ZipArchive(objFileSystemZipFile)
 
             If strPass <> "" Then
                 objArchive.DefaultEncryptionPassword = strPass
