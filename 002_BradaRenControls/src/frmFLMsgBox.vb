@@ -134,7 +134,7 @@ Public Class frmFLMsgBox
         Next intLoop
 
         ' Adds one row pitch for each row after the first, counted as (Length - 1) \ columns.
-        Me.Height = CInt(pnlBack.Top + (intButtonTop + 75) + ((intMaxButtonHeight + intButtonTopMargin) * ((strButtons.Length - 1) \ intButtonColumnCount)))
+        Me.Height = pnlBack.Top + (intButtonTop + 75) + ((intMaxButtonHeight + intButtonTopMargin) * ((strButtons.Length - 1) \ intButtonColumnCount))
 
         Me.lblTitle.Text = strTitle
         Me.Text = strTitle
