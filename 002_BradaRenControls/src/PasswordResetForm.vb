@@ -53,7 +53,7 @@ Public Class PasswordResetForm
                 .UseShellExecute = True,
                 .Verb = "Open"
             }
-            Dim processStartedFine = Process.Start(startInfo)
+            Process.Start(startInfo)
         Catch ex As Exception
             Clipboard.SetText(document)
             MessageBox.Show($"Unable to start the default web browser.  Open your browser to navigate to '{document}'.  The url has been copied to the clipboard so you can paste it in the address field.")
