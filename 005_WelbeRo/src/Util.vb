@@ -302,7 +302,7 @@ Public Class Util
 		Catch ex As Exception
 			' Errors are shown to the user and not rethrown, so the caller cannot tell whether
 			' unpacking succeeded.
-			MessageBox.Show("There was an error unpacking the installer: " & vbCrLf & ex.Message.ToString)
+			MessageBox.Show("There was an error unpacking the installer: " & vbCrLf & ex.Message)
 		Finally
 			m_mrManualResetEvent.Set()
 		End Try
