@@ -192,11 +192,11 @@ Public Class frmOptions
 
 
                 If Trim(strPath.ToString) = "" OrElse
-                    Not Directory.Exists(CStr(strPath.ToString)) Then
+                    Not Directory.Exists(strPath.ToString) Then
                     sfdDialog.InitialDirectory =
                         System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
                 Else
-                    sfdDialog.InitialDirectory = CStr(strPath.ToString)
+                    sfdDialog.InitialDirectory = strPath.ToString
                 End If
                 sfdDialog.Filter = "*.*|*.*"
                 sfdDialog.FileName = "Claim Files Location"
@@ -244,11 +244,11 @@ Public Class frmOptions
 
 
                 If Trim(strPath.ToString) = "" OrElse
-                    Not Directory.Exists(CStr(strPath.ToString)) Then
+                    Not Directory.Exists(strPath.ToString) Then
                     sfdDialog.InitialDirectory =
                         System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
                 Else
-                    sfdDialog.InitialDirectory = CStr(strPath.ToString)
+                    sfdDialog.InitialDirectory = strPath.ToString
                 End If
                 sfdDialog.Filter = "*.*|*.*"
                 sfdDialog.FileName = "Report Files Location"
