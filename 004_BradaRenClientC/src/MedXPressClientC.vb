@@ -1385,8 +1385,7 @@ Class MedXPressClientC
                 strResponse = "NOT A VALID OUTBOUND FILE"
                 Return Results.InvalidClaimFile
             End If
-            Dim ftTest = GetCarrierSubmitterInfoFromOutboundFile(strFileData, strFileType, strTmpSubmitter, Nothing, Nothing, strResponse)
-            CarrierInfo = ftTest
+            CarrierInfo = GetCarrierSubmitterInfoFromOutboundFile(strFileData, strFileType, strTmpSubmitter, Nothing, Nothing, strResponse)
             If CarrierInfo Is Nothing Then
                 If strResponse = "" Then strResponse = "INVALID CARRIER"
                 Return Results.MXCInvalidCarrier

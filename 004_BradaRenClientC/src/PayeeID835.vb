@@ -254,8 +254,7 @@ Public Class PayeeID835
         Get
             ' There is no length check here: the REF line needs at least one element after the
             ' segment ID, or this throws IndexOutOfRangeException.
-            Dim strCode As String = PAYEE.Arr(intIndex).strArrData(1)
-            Return strCode
+            Return PAYEE.Arr(intIndex).strArrData(1)
 
         End Get
 
@@ -265,8 +264,7 @@ Public Class PayeeID835
 
         Get
             ' Needs a second element after the segment ID; a shorter REF line throws.
-            Dim StrRef As String = PAYEE.Arr(intIndex).strArrData(2)
-            Return StrRef
+            Return PAYEE.Arr(intIndex).strArrData(2)
         End Get
 
     End Property

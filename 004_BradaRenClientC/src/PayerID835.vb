@@ -211,8 +211,7 @@ Public Class PayerID835
         Get
             ' The REF line must have at least one element after the segment ID (two for REF_02),
             ' or this throws IndexOutOfRangeException.
-            Dim strCode As String = PAYER.Arr(intIndex).strArrData(1)
-            Return strCode
+            Return PAYER.Arr(intIndex).strArrData(1)
 
         End Get
 
@@ -221,8 +220,7 @@ Public Class PayerID835
     Public ReadOnly Property REF_02_ReferenceIdent(intIndex As Integer) As String
 
         Get
-            Dim StrRef As String = PAYER.Arr(intIndex).strArrData(2)
-            Return StrRef
+            Return PAYER.Arr(intIndex).strArrData(2)
         End Get
 
     End Property
