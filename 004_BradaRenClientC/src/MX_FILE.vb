@@ -288,7 +288,7 @@ Public Class MX_FILE
         Dim strSegDelim As String = "*"
         Dim strLineDelim As String = "~"
         Dim strLines() As String = {}
-        intFileVersion = 0
+        intFileVersion = FileVersions.None
 
 
         'If the file data is 45 characters or longer, lets assume its an acknowledgement.

@@ -344,7 +344,7 @@ Class MedXPressClientC
         Dim strType As String
         Dim CarrierInfo As CarrierItem = Nothing
         Dim strSubmitter As String = ""
-        Dim FileVersion As FileVersions = CType(0, FileVersions)
+        Dim FileVersion As FileVersions = FileVersions.None
         Dim thisDateTime As String = ""
         Dim strRejectReason As String
 
@@ -932,7 +932,7 @@ Class MedXPressClientC
         Dim sbData As System.Text.StringBuilder
         Dim CurFileType As String
         Dim strCurrentSubmitter As String
-        Dim RecFileVersion As FileVersions = CType(0, FileVersions)
+        Dim RecFileVersion As FileVersions = FileVersions.None
         Dim strCarrierName As String = ""
         Dim newFilePath As String = ""
         Dim strMaxName As String = ""
@@ -1371,7 +1371,7 @@ Class MedXPressClientC
     Private Shared Function WrapTheFile(strSrcFile As String, ByRef strNewFile As String, ByRef strResponse As String) As Results
         Dim strHeader, strFooter, strFileData As String
         Dim strFileType As String
-        Dim strTmpFileVer As FileVersions = CType(0, FileVersions)
+        Dim strTmpFileVer As FileVersions = FileVersions.None
         Dim strTmpSubmitter As String = ""
         Dim CarrierInfo As CarrierItem
         Dim strCurrentDate As String
