@@ -559,10 +559,10 @@ Public Class MX_FILE
 
         FileType = GetTypeFromFileData(strFileData, FileVersion)
         Select Case FileType
-            ' "277" is the same value as FILE_TYPE_277 and FILE_TYPE_277ca. These inbound types
+            ' FILE_TYPE_277 is the same value as FILE_TYPE_277ca. These inbound types
             ' take the carrier from the ISA header; the outbound types read it from the submitter
             ' data.
-            Case FILE_TYPE_835, FILE_TYPE_997, FILE_TYPE_TA1, "277", FILE_TYPE_271, FILE_TYPE_999
+            Case FILE_TYPE_835, FILE_TYPE_997, FILE_TYPE_TA1, FILE_TYPE_277, FILE_TYPE_271, FILE_TYPE_999
                 cliCarrier = GetCarrierFromInBoundISA(strData, Submitter, DateTime)
 
             Case FILE_TYPE_837, FILE_TYPE_270, FILE_TYPE_276

@@ -457,7 +457,7 @@ Class MedXPressClientC
                 ' The limit is in bytes but is compared with the string's character count. 837
                 ' files use the X12 limit; other outbound types use the data transfer limit.
                 Dim intMaxFileSize As Integer
-                If ftFileType = "837" Then
+                If ftFileType = MX_FILE.FILE_TYPE_837 Then
                     intMaxFileSize = FileUploadSizeSettings.X12Size(FileUploadSizeSettings.SizeTypes.Byte)
                 Else
                     intMaxFileSize = FileUploadSizeSettings.DataTransferSize(FileUploadSizeSettings.SizeTypes.Byte)
@@ -845,7 +845,7 @@ Class MedXPressClientC
                 RaiseEvent DownloadStatus(intIndex, 100, strFiles.Length)
                 Continue For
             End If
-            If strFiles(intIndex).FileType = "MSH" Then
+            If strFiles(intIndex).FileType = MX_FILE.FILE_TYPE_HL7_2XX Then
                 rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, strFiles(intIndex).Name, WebMedXpressV2.FileTypes.Lab, intIndex, strFiles.Length, strResp)
             Else
                 rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, strFiles(intIndex).Name, WebMedXpressV2.FileTypes.X12, intIndex, strFiles.Length, strResp)
@@ -1098,11 +1098,11 @@ Class MedXPressClientC
                         ' Rejected acknowledgements are printed only when Print999Rejections
                         ' is set. 999 files use the formatted acknowledgement printout; 997
                         ' files print their raw segments under a header.
-                        If CurFileType = "999" Then
+                        If CurFileType = MX_FILE.FILE_TYPE_999 Then
                             If Not Scrub997(sbData.ToString()) Then
                                 If Settings.Print999Rejections Then Print999(sbData.ToString())
                             End If
-                        ElseIf CurFileType = "997" Then
+                        ElseIf CurFileType = MX_FILE.FILE_TYPE_997 Then
                             If Not Scrub997(sbData.ToString()) Then
                                 If Settings.Print999Rejections Then
                                     Dim Header As String = "This file shows that one or more of your claims for a transmitted claim file was rejected.  Please review the file and correct the errors.  If you do not understand the contents of this file, please contact your vendor.  If you do not wish to see this report, clear the MedXpress option labeled 'Automatically Print Rejected 997 Reports.'"
@@ -1561,7 +1561,7 @@ Class MedXPressClientC
     ''' <remarks></remarks>
     Friend Shared Function GetCarrierSubmitterInfoFromOutboundFile(ByVal strData As String, ByVal strFileType As String, ByRef strSubmitter As String, ByRef strPayerID As String, ByRef strDateTime As String, ByRef strRejectReason As String) As CarrierItem
         Select Case strFileType
-            Case "837", "270", "276"
+            Case MX_FILE.FILE_TYPE_837, MX_FILE.FILE_TYPE_270, MX_FILE.FILE_TYPE_276
                 Return GetCarrierSubmitterInfoFromOutboundX12(strData, strSubmitter, strPayerID, strDateTime, strRejectReason)
             Case Else
                 Return Nothing

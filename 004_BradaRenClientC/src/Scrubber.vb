@@ -280,7 +280,7 @@ Public Class Scrubber
 
     Public Function ScrubFile(ByVal strData As String, ByVal ft As String, ByRef excResponse As Exception) As SCRUB_RESULTS
         ' Only 837 data is scrubbed. Any other type returns Success with no checks.
-        If 1 = If(ft = "837", 1, 0) Then
+        If 1 = If(ft = MX_FILE.FILE_TYPE_837, 1, 0) Then
             Return Scrub837(strData, excResponse)
         End If
         Return SCRUB_RESULTS.Success

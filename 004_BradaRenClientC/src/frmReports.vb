@@ -250,7 +250,7 @@ Public Class frmReports
             ' The test keeps every file when the box is unchecked and only 835 files when it is
             ' checked. Unchecked, (False Xor type<>"835") Or type="835" is true for any type;
             ' checked, (True Xor type<>"835") is true only for 835, the same as the Or term.
-            If (chkOnlyRemits.Checked Xor tx.FileType <> "835") Or tx.FileType = "835" Then
+            If (chkOnlyRemits.Checked Xor tx.FileType <> MX_FILE.FILE_TYPE_835) Or tx.FileType = MX_FILE.FILE_TYPE_835 Then
                 lstMXFiles.Add(tx)
             End If
             ' The closing flag is checked after every file so leaving the form ends the load
@@ -313,7 +313,7 @@ Public Class frmReports
     ''' filled it. For example, 1234567.5 paid shows as "1,234,567.50".
     ''' </summary>
     Private Sub ShowProperLabels(ByVal tx As MX_FILE, ByVal dblTotalPaid As Double)
-        If tx.FileType = "835" Then
+        If tx.FileType = MX_FILE.FILE_TYPE_835 Then
             Me.lblSelected.Text = "Electronic Remittance Advice - " & tx.CarrierName & " (EFT #" & tx.EftNumber & ", $" & Format(dblTotalPaid, "###,###,##0.00") & " paid): " & vbNewLine & tx.Name
             Me.btnViewEntire.Text = VIEW_ENTIRE_REMIT
             Me.btnViewItem.Text = VIEW_CLAIM
@@ -423,7 +423,7 @@ Public Class frmReports
         Dim sFDRes As New ShowFileDetailResult
         sFDRes.Remit = Nothing
         sFDRes.ParseResult = Remittance835.ParseEOBResult.Error
-        If tx.FileType = "835" Then
+        If tx.FileType = MX_FILE.FILE_TYPE_835 Then
             Try
                 sFDRes.Remit = New Remittance835(New FileInfo(tx.FullPath))
             Catch ex As Exception
@@ -481,7 +481,7 @@ Public Class frmReports
         End If
         Dim tx As MX_FILE = Me.GetSelectedFileTXFile
         If tx IsNot Nothing Then
-            If tx.FileType = "835" Then
+            If tx.FileType = MX_FILE.FILE_TYPE_835 Then
                 ' A ver2 file is shown only after Check5010Options returns True; other versions
                 ' are shown directly. Files that are not 835 do nothing here.
                 If tx.FileVersion <> BradaRen.ClientC.Common.Core.FileVersions.ver2 OrElse Me.Check5010Options Then 'only check if file type is 5010
@@ -520,7 +520,7 @@ Public Class frmReports
             Exit Sub
         End If
         Dim length As Long = FileLen(tx.FullPath)
-        If tx.FileType = "835" Then
+        If tx.FileType = MX_FILE.FILE_TYPE_835 Then
             ' Lengths are in bytes: an 835 under 120 bytes, or any other file under 20, is
             ' refused.
             If length < MIN_835_FILE_LENGTH Then
