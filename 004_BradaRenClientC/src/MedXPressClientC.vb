@@ -1453,22 +1453,21 @@ Class MedXPressClientC
         Dim strTemp As String
         Dim aData As String()
         Dim aSeg As String()
-        ' The naming here is reversed from the other parsers: strSegDelimiter holds the
-        ' element separator at index 3, and strDataDelimiter holds the segment terminator at
-        ' index 105.
+        ' strSegDelimiter holds the element separator at index 3, and strLineDelimiter holds
+        ' the segment terminator at index 105.
         Dim strSegDelimiter As String = strData.Substring(3, 1)
-        Dim strDataDelimiter As String = strData.Substring(105, 1)
-        Dim strNewLIne As String = ""
+        Dim strLineDelimiter As String = strData.Substring(105, 1)
+        Dim strNewLine As String = ""
         strTemp = strData
         ' A CR or LF right after the ISA terminator means the file has one segment per line.
         ' All CR/LF are removed for parsing, and each terminator is rejoined with a CRLF after
         ' it.
         If strTemp.Substring(106, 1) = vbLf Or strTemp.Substring(106, 1) = vbCr Then
-            strNewLIne = vbNewLine
+            strNewLine = vbNewLine
             strTemp = strTemp.Replace(vbCr, "").Replace(vbLf, "")
         End If
 
-        aData = Split(strTemp, strDataDelimiter)
+        aData = Split(strTemp, strLineDelimiter)
         ' The last piece, after the final terminator, is never inspected and is rejoined
         ' unchanged.
         For i As Integer = 0 To aData.Length - 2
@@ -1496,7 +1495,7 @@ Class MedXPressClientC
             End If
         Next
         ' strData is replaced only here, after every segment has been checked.
-        strData = Join(aData, strDataDelimiter & strNewLIne)
+        strData = Join(aData, strLineDelimiter & strNewLine)
         Return True
     End Function
 
@@ -1577,7 +1576,7 @@ Class MedXPressClientC
         Dim strOrgSubmitter As String = ""
         Dim cCarrier As CarrierItem = Nothing
         Dim cVer As FileVersions = -1
-        Dim strDateDelimiter As String = "*"
+        Dim strDataDelimiter As String = "*"
         Dim strNewLine As String = "~"
 
         strRejectReason = ""
@@ -1592,13 +1591,13 @@ Class MedXPressClientC
         ' An X12 interchange opens with a fixed-width ISA segment of 106 characters. The
         ' character at index 3 separates elements and the character at index 105 ends
         ' segments, so both are read from the file and not assumed.
-        strDateDelimiter = strData.Substring(3, 1)
+        strDataDelimiter = strData.Substring(3, 1)
         strNewLine = strData.Substring(105, 1)
 
         aSegs = Split(strData, strNewLine)
 
         For i As Integer = 0 To aSegs.Length - 1
-            aData = Split(aSegs(i), strDateDelimiter)
+            aData = Split(aSegs(i), strDataDelimiter)
             ' The file has already been checked to start with ISA, and the loop exits at the
             ' ISA segment, so in practice this checks only that segment. ISA plus its sixteen
             ' elements gives 17 parts; fewer means a truncated header.
