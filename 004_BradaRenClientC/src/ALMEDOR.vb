@@ -59,18 +59,18 @@ Public Class ALMEDOR
     End Function
 
 
-    Public Shared Function FileVersionsString(strFileVersions As FileVersions) As String
+    Public Shared Function FileVersionsString(intFileVersions As FileVersions) As String
         'Must be built to work with future consecutive versions - e.g.: AppointmentList + X12 + XML [CSV/Whatever File Format"]
         Dim lstVersions As List(Of String)
         Dim strDelimiter As String
 
-        If strFileVersions = Nothing OrElse strFileVersions = -1 Then Return "Unknown"
+        If intFileVersions = Nothing OrElse intFileVersions = -1 Then Return "Unknown"
 
         'Set it based on available values.
         lstVersions = New List(Of String)
-        If (strFileVersions And FileVersions.AppointmentList) = FileVersions.AppointmentList Then lstVersions.Add("Appt List")
-        If (strFileVersions And FileVersions.X12) = FileVersions.X12 Then lstVersions.Add("X12 5010")
-        If (strFileVersions And FileVersions.XML) = FileVersions.XML Then lstVersions.Add("XML")
+        If (intFileVersions And FileVersions.AppointmentList) = FileVersions.AppointmentList Then lstVersions.Add("Appt List")
+        If (intFileVersions And FileVersions.X12) = FileVersions.X12 Then lstVersions.Add("X12 5010")
+        If (intFileVersions And FileVersions.XML) = FileVersions.XML Then lstVersions.Add("XML")
 
         If lstVersions.Count < 1 Then Return "Unknown"
         If lstVersions.Count > 1 Then lstVersions(lstVersions.Count - 1) = "or " & lstVersions(lstVersions.Count - 1)

@@ -275,25 +275,25 @@ Class MedXPressClientC
     End Function
 
     Public Shared Function GetReportFiles(ByRef strResult As String) As Boolean
-        Dim szReports As New List(Of MX_FILE)
+        Dim lstReports As New List(Of MX_FILE)
         Dim intFileCount As Integer = 0
 
-        If GetReports(szReports, intFileCount, strResult) = Results.Success Then
-            If szReports.Count <= 0 Then
+        If GetReports(lstReports, intFileCount, strResult) = Results.Success Then
+            If lstReports.Count <= 0 Then
                 strResult = "There are no reports to download." & vbNewLine
                 Return True
             Else
                 strResult = intFileCount & " reports were downloaded." & vbNewLine
                 Dim blnReturn As Boolean = False
-                For i As Integer = 0 To szReports.Count - 1
+                For i As Integer = 0 To lstReports.Count - 1
                     ' Only files that had to be downloaded can fail. Files already in RECEIVED
                     ' are never listed as failures.
-                    If Not szReports.Item(i).Successful And Not szReports.Item(i).IsLocal Then
+                    If Not lstReports.Item(i).Successful And Not lstReports.Item(i).IsLocal Then
                         If Not blnReturn Then
                             blnReturn = True
                             strResult &= "The following files were not successfully downloaded:" & vbNewLine
                         End If
-                        strResult &= szReports(i).Name & " - " & szReports.Item(i).Status & vbNewLine
+                        strResult &= lstReports(i).Name & " - " & lstReports.Item(i).Status & vbNewLine
                     End If
                 Next
                 Return Not blnReturn
@@ -817,13 +817,13 @@ Class MedXPressClientC
         Next
     End Sub
 
-    Public Shared Function ConfirmOldDownloads(strFiles() As MX_FILE) As Results
+    Public Shared Function ConfirmOldDownloads(aFiles() As MX_FILE) As Results
         Using isStore As New LANTAVIA.Storage(LANTAVIA.Storage.StorageLocations.Shared)
-            For i As Integer = 0 To strFiles.Length - 1
+            For i As Integer = 0 To aFiles.Length - 1
                 ' Only names still present in OLD are restored. Existing files in RECEIVED are
                 ' overwritten.
-                If isStore.FileExists(CurrentAccount.Path & "OLD\" & strFiles(i).Name) Then
-                    isStore.CopyFile(CurrentAccount.Path & "OLD\" & strFiles(i).Name, CurrentAccount.Path & "RECEIVED\" & strFiles(i).Name, True)
+                If isStore.FileExists(CurrentAccount.Path & "OLD\" & aFiles(i).Name) Then
+                    isStore.CopyFile(CurrentAccount.Path & "OLD\" & aFiles(i).Name, CurrentAccount.Path & "RECEIVED\" & aFiles(i).Name, True)
                 End If
             Next
         End Using
@@ -831,31 +831,31 @@ Class MedXPressClientC
     End Function
 
 #Region "Download From webservice"
-    Private Shared Function DownloadFiles(strFiles() As MX_FILE) As Results
+    Private Shared Function DownloadFiles(aFiles() As MX_FILE) As Results
         Dim rslt As Results
         Dim strResp As String
         Dim intIndex As Integer
 
         ' Always returns Success. Each file's result is left in its Successful and Status
         ' fields, which GetReportFiles reports.
-        For intIndex = 0 To strFiles.Length - 1
-            RaiseEvent DownloadStatus(intIndex, 0, strFiles.Length)
+        For intIndex = 0 To aFiles.Length - 1
+            RaiseEvent DownloadStatus(intIndex, 0, aFiles.Length)
             strResp = ""
-            If strFiles(intIndex).IsLocal Then
-                RaiseEvent DownloadStatus(intIndex, 100, strFiles.Length)
+            If aFiles(intIndex).IsLocal Then
+                RaiseEvent DownloadStatus(intIndex, 100, aFiles.Length)
                 Continue For
             End If
-            If strFiles(intIndex).FileType = MX_FILE.FILE_TYPE_HL7_2XX Then
-                rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, strFiles(intIndex).Name, WebMedXpressV2.FileTypes.Lab, intIndex, strFiles.Length, strResp)
+            If aFiles(intIndex).FileType = MX_FILE.FILE_TYPE_HL7_2XX Then
+                rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, aFiles(intIndex).Name, WebMedXpressV2.FileTypes.Lab, intIndex, aFiles.Length, strResp)
             Else
-                rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, strFiles(intIndex).Name, WebMedXpressV2.FileTypes.X12, intIndex, strFiles.Length, strResp)
+                rslt = GetFile(Settings.AccountName.Decrypted, Settings.AccountSerial.Decrypted, aFiles(intIndex).Name, WebMedXpressV2.FileTypes.X12, intIndex, aFiles.Length, strResp)
             End If
             If rslt = Results.Success Then
-                strFiles(intIndex).Successful = True
-                strFiles(intIndex).Status = ""
+                aFiles(intIndex).Successful = True
+                aFiles(intIndex).Status = ""
             Else
-                strFiles(intIndex).Successful = False
-                strFiles(intIndex).Status = strResp
+                aFiles(intIndex).Successful = False
+                aFiles(intIndex).Status = strResp
             End If
         Next
 
@@ -1371,7 +1371,7 @@ Class MedXPressClientC
     Private Shared Function WrapTheFile(strSrcFile As String, ByRef strNewFile As String, ByRef strResponse As String) As Results
         Dim strHeader, strFooter, strFileData As String
         Dim strFileType As String
-        Dim strTmpFileVer As FileVersions = FileVersions.None
+        Dim intTmpFileVer As FileVersions = FileVersions.None
         Dim strTmpSubmitter As String = ""
         Dim CarrierInfo As CarrierItem
         Dim strCurrentDate As String
@@ -1380,7 +1380,7 @@ Class MedXPressClientC
         Try
             FileUtil.GetFileData(strSrcFile, strFileData, True)
 
-            strFileType = MX_FILE.GetTypeFromFileData(strFileData, strTmpFileVer)
+            strFileType = MX_FILE.GetTypeFromFileData(strFileData, intTmpFileVer)
             If Not MX_FILE.IsValidOutboundFileType(strFileType) Then
                 strResponse = "NOT A VALID OUTBOUND FILE"
                 Return Results.InvalidClaimFile
