@@ -119,9 +119,9 @@ Public Class FileTransfer
             m_WSFileUL.IsStreamOwner = True
 
             ' Start upload and wait for completion event
-            Dim dlth As New Threading.Thread(AddressOf m_WSFileUL.Upload)
-            dlth.Name = "Upload Thread"
-            dlth.Start()
+            Dim ulth As New Threading.Thread(AddressOf m_WSFileUL.Upload)
+            ulth.Name = "Upload Thread"
+            ulth.Start()
             ' Blocks the calling thread until the error or completion handler sets the event.
             ' Without that Set call, this line never returns.
             m_ManualResetEvent.WaitOne()

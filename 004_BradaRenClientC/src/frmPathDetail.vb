@@ -6,7 +6,7 @@ Public Class frmPathDetail
 
 #Region "Initialization / Definition"
 
-    Private m_strFileTypes As List(Of FileTypeItem)
+    Private m_lstFileTypes As List(Of FileTypeItem)
     Private m_ReportsControlList As List(Of Control)
     Private m_ClaimsControlList As List(Of Control)
 
@@ -45,35 +45,35 @@ Public Class frmPathDetail
     End Sub
 
     Private Sub LoadFileTypes()
-        m_strFileTypes = New List(Of FileTypeItem)
+        m_lstFileTypes = New List(Of FileTypeItem)
         ' These are Strings added to a List(Of FileTypeItem), so each one goes through a
         ' conversion from String to FileTypeItem.
-        m_strFileTypes.Add("DEFAULT")
+        m_lstFileTypes.Add("DEFAULT")
 
-        m_strFileTypes.Add("835")
+        m_lstFileTypes.Add("835")
 
-        m_strFileTypes.Add("277")
+        m_lstFileTypes.Add("277")
 
-        m_strFileTypes.Add("997")
+        m_lstFileTypes.Add("997")
 
-        m_strFileTypes.Add("999")
+        m_lstFileTypes.Add("999")
 
-        m_strFileTypes.Add("TA1")
+        m_lstFileTypes.Add("TA1")
         ' TRN, VAL, GEN and RPT are offered only for the DEFAULT submitter.
         If (cmbSubmitters.SelectedItem.ToString.ToUpper = "DEFAULT") Then
-            m_strFileTypes.Add("TRN")
-            m_strFileTypes.Add("VAL")
-            m_strFileTypes.Add("GEN")
+            m_lstFileTypes.Add("TRN")
+            m_lstFileTypes.Add("VAL")
+            m_lstFileTypes.Add("GEN")
 
-            m_strFileTypes.Add("RPT")
+            m_lstFileTypes.Add("RPT")
         End If
 
-        m_strFileTypes = m_strFileTypes
+        m_lstFileTypes = m_lstFileTypes
         cmbFileType.DisplayMember = "FileTypeName"
         cmbFileType.ValueMember = "FileType"
         ' DisplayMember and ValueMember are set before the binding so the first display already
         ' uses them.
-        cmbFileType.DataSource = m_strFileTypes
+        cmbFileType.DataSource = m_lstFileTypes
         cmbFileType.Refresh()
         cmbFileType.SelectedIndex = 0
     End Sub
