@@ -408,7 +408,7 @@ Public Class Print999
                     sb.AppendLine(String.Format("{0} {1}", "                       Loop Containing Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentLoop(x)))
                 End If
                 If e999.DataElementNotes(intId).SituationalSegmentElementPosition(x) > 0 Then
-                    sb.AppendLine(String.Format("{0} {1}{2}{3}{4}{5}", "                    Data Element Position In Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentCode(x), Format(e999.DataElementNotes(intId).SituationalSegmentElementPosition(x), "00"), IIf(e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x) > 0, ":", ""), e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x), IIf(e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x) > 0, "-", ""), e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x)))
+                    sb.AppendLine(String.Format("{0} {1} {2}{3}{4}", "                    Data Element Position In Segment:".PadRight(60), e999.DataElementNotes(intId).SituationalSegmentCode(x), Format(e999.DataElementNotes(intId).SituationalSegmentElementPosition(x), "00"), IIf(e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x) > 0, ":" & e999.DataElementNotes(intId).SituationalSegmentElementCompositePosition(x), ""), IIf(e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x) > 0, "-" & e999.DataElementNotes(intId).SituationalSegmentElementRepeatingPosition(x), "")))
                 End If
             Next
         Next
@@ -436,6 +436,7 @@ Public Class Print999
             Do
 
                 blnHasMoreData = False
+                intMargin1 = False
 
                 ' All three counters advance on every pass, including passes that draw
                 ' nothing. m_intTotalPages is the number the draw checks compare against.
@@ -527,8 +528,9 @@ Public Class Print999
                                 sfSize = e.Graphics.MeasureString(strText, fntPrint)
                                 ' The bottom of the text must end strictly above the bottom
                                 ' margin. Otherwise the whole block moves to the next page; it
-                                ' is never split.
-                                If (sfSize.Height + sngY) < (e.MarginBounds.Height + e.MarginBounds.Y) Then
+                                ' is never split. A block taller than the page is drawn at the
+                                ' top of a page of its own, as no page would hold it.
+                                If (sfSize.Height + sngY) < (e.MarginBounds.Height + e.MarginBounds.Y) OrElse sngY = e.MarginBounds.Y Then
 
                                     ' only display page header when actually printing this page
                                     If m_intPageToPrint < 0 OrElse m_intPageToPrint = m_intTotalPages Then e.Graphics.DrawString(strText, fntPrint, Brushes.Black, e.MarginBounds.X, sngY)
@@ -556,11 +558,15 @@ Public Class Print999
                                 End If
 
                                 ' Determine if there is room for this text
+                                sfSize = e.Graphics.MeasureString(strText, fntPrint)
                                 If (sfSize.Height + sngY) < (e.MarginBounds.Height + e.MarginBounds.Y) Then
-                                    sfSize = e.Graphics.MeasureString(strText, fntPrint)
                                     ' only display page header when actually printing this page
                                     If m_intPageToPrint < 0 OrElse m_intPageToPrint = m_intTotalPages Then e.Graphics.DrawString(strText, fntPrint, Brushes.Black, e.MarginBounds.X, sngY)
                                     sngY = CInt(sngY + sfSize.Height) + 2
+                                Else
+                                    ' no room: the header moves to the next page
+                                    intMargin1 = True
+                                    blnHasMoreData = True
                                 End If
 
                                 Exit Do
@@ -572,8 +578,8 @@ Public Class Print999
                             sngY = sngY + 2
                         Loop
 
-                        ' A detail did not fit. The response and detail counters stay put, so
-                        ' the next page resumes at that same detail.
+                        ' A detail, or a response header without details, did not fit. The
+                        ' response and detail counters stay put, so the next page resumes there.
                         If intMargin1 Then
                             Exit Do
                         End If
@@ -652,6 +658,8 @@ Public Class Print999
         m_blnPrintGlossary = False
         m_intSTPage = 0
         m_intCurrentST = 0
+        m_intCurrentResponse = 0
+        m_intCurrentResponseDetail = 0
     End Sub
 
     Friend Overrides Sub OnEndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
