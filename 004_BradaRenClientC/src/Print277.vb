@@ -404,7 +404,7 @@ Public Class Print277
 
         strResult = ""
         Do
-            If strData.Length < intMaxLengthPerLine - intIndentLines Then
+            If strData.Length <= intMaxLengthPerLine - intIndentLines Then
                 If strResult <> "" Then
                     strResult = strResult & ControlChars.CrLf.PadRight(intIndentLines + 2)
                 End If
@@ -485,7 +485,7 @@ Public Class Print277
 
                         ' Service line details
                         For intSV = 0 To m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo.Count - 1
-                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(intSV)
+                            strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).ClaimStatus(0)
                             PopulateCodeLists(strCurCode, dcCat, dcCode, dcEnt)
 
                             strCurCode = m_ca277(intST).ServiceDetail(intSD).PatientDetail(intPT).ClaimDetail(intCL).ServiceInfo(intSV).StatusCode
@@ -826,6 +826,9 @@ Public Class Print277
         m_intCurrentST = 0
         m_intCurrentSD = 0
         m_intCurrentPT = 0
+        m_intCurrentPTClaimStart = 0
+        m_intCurrentPTStatusStart = 0
+        m_intCurrentPTServiceStart = 0
     End Sub
 
 
