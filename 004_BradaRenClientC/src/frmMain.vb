@@ -201,7 +201,7 @@ Public Class frmMain
     Private Function FillUploadFileList(ByVal intState As ButtonState) As ButtonState
 
         If Me.InvokeRequired Then
-            Return CInt(Me.Invoke(New FillFileListDelegate(AddressOf FillDownloadFileList), intState))
+            Return CInt(Me.Invoke(New FillFileListDelegate(AddressOf FillUploadFileList), intState))
         End If
 
 
