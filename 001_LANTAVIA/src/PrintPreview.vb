@@ -452,8 +452,10 @@ Public Class PrintPreview
         ' Mono's print graphics place text in points whatever the page unit, while lines follow
         ' it. Points scaled to hundredths of an inch are the Display unit, so both land where the
         ' host measured them. This handler is attached before the host's, so it runs first.
+        ' Mono keeps one Graphics for the whole job, so the scale is set anew on each page.
         If m_intPrintAction = PrintAction.PrintToPrinter Then
             e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ResetTransform()
             e.Graphics.ScaleTransform(0.72F, 0.72F)
         End If
     End Sub

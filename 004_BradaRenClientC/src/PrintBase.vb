@@ -55,10 +55,12 @@ Public MustInherit Class PrintBase
     ''' <summary>
     ''' Mono's print graphics place text in points whatever the page unit, while lines follow it.
     ''' Points scaled to hundredths of an inch are the Display unit, so both land where the
-    ''' subclass measured them.
+    ''' subclass measured them. Mono keeps one Graphics for the whole job, so the scale is set
+    ''' anew on each page, not applied on top of the last page's.
     ''' </summary>
     Private Sub OnPreparePage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ResetTransform()
         e.Graphics.ScaleTransform(0.72F, 0.72F)
     End Sub
 
