@@ -2,8 +2,9 @@ Imports System.IO
 Imports BradaRen.ClientC
 Imports Xunit
 
-' The rules the reports rest on: the 999's codes and their texts, the 277's status columns and code
-' explanations, the 835's claim list, totals and glossary, and "Print Current Page".
+' The rules the reports rest on: the 999's codes and their texts and its page breaks, the 277's status
+' columns, code explanations and page breaks, the 835's claim list, totals and glossary, and "Print
+' Current Page".
 Public Class ReportRulesTests
 
     <Fact>
@@ -23,6 +24,60 @@ Public Class ReportRulesTests
     End Sub
 
     <Fact>
+    Public Sub A999sResponsesEachPrintOnceAndOnePageAlonePrintsAsInTheWholeReport()
+        ' 24 responses over several pages, every fourth rejected with an element note.
+        Dim strBase As String = File.ReadAllText(DataFile("ack.999"))
+        Dim sb As New Text.StringBuilder(strBase.Substring(0, strBase.IndexOf("ST*999")) & "ST*999*0001*005010X231A1~AK1*HC*1234*005010X222A1~")
+        For i As Integer = 1 To 24
+            sb.Append("AK2*837*" & i.ToString("0000") & "*005010X222A1~" & If(i Mod 4 = 1, "IK3*NM1*8*2010BA*8~IK4*9*67*7*BADID~CTX*SITUATIONAL TRIGGER*NM1*8**9~IK5*R*5~", "IK5*A~"))
+        Next
+        sb.Append("AK9*P*24*24*18~SE*99*0001~" & strBase.Substring(strBase.IndexOf("GE*")))
+        Dim strData As String = sb.ToString
+        Dim p As New Print999(New Acknowledgement999(strData), True)
+        ' Page 2 alone, page 3 alone, then the whole report as the next job; then from the viewer,
+        ' page 3 alone and the whole report.
+        Dim lstPrinted As List(Of String()) = PrintedPdfs(5, "Printed From", Sub()
+                                                                                 p.PageToPrint = 2
+                                                                                 p.Document.Print()
+                                                                                 p.PageToPrint = 3
+                                                                                 p.Document.Print()
+                                                                                 p.Document.Print()
+                                                                                 InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.ACK999, strData, Point.Empty)),
+                                                                                          Sub(frm, pp)
+                                                                                              ClickTool(pp, "tsbLast")
+                                                                                              Find(Of Button)(frm, "btnPrint").PerformClick()
+                                                                                              ClickTool(pp, "tsbPrint")
+                                                                                          End Sub)
+                                                                             End Sub)
+        Dim fnNumbers As Func(Of String, Integer()) = Function(t) Text.RegularExpressions.Regex.Matches(t, "\(ST02\): +(\d+)").Cast(Of Text.RegularExpressions.Match).Select(Function(m) CInt(m.Groups(1).Value)).ToArray()
+        Dim intPage2() As Integer = fnNumbers(lstPrinted(0).Single())
+        Dim intPage3() As Integer = fnNumbers(lstPrinted(1).Single())
+        ' Page 3 alone goes on where page 2 alone ended, and is page 3 of the whole report.
+        Assert.NotEmpty(intPage3)
+        Assert.Equal(Enumerable.Range(intPage2.First(), intPage2.Length + intPage3.Length), intPage2.Concat(intPage3))
+        Assert.Equal(Enumerable.Range(1, 24), fnNumbers(String.Join(vbLf, lstPrinted(2))))
+        Assert.Equal(Flat(lstPrinted(1).Single()).Trim(), Flat(lstPrinted(2)(2)).Trim())
+        Assert.Contains("Data Element Position In Segment: NM1 09", Flat(String.Join(vbLf, lstPrinted(2))))
+        Assert.Equal(Enumerable.Range(1, 24), fnNumbers(String.Join(vbLf, lstPrinted(4))))
+        Assert.Equal(Flat(lstPrinted(3).Single()).Trim(), Flat(lstPrinted(4)(2)).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub A999DetailTallerThanAPageTakesAPageOfItsOwn()
+        Dim strData As String = File.ReadAllText(DataFile("ack.999")).Replace("CTX*CLM01:PCN001~", String.Concat(Enumerable.Repeat("CTX*SITUATIONAL TRIGGER*CLM*12**5:3~", 40)))
+        Dim p As New Print999(New Acknowledgement999(strData), True)
+        Dim intPages As Integer
+        p.Document.PrintController = New Printing.PreviewPrintController
+        ' Ends a run that would not end by itself.
+        AddHandler p.Document.PrintPage, Sub(s, e)
+                                             intPages += 1
+                                             If intPages = 20 Then e.HasMorePages = False
+                                         End Sub
+        p.Document.Print()
+        Assert.Equal(2, intPages)
+    End Sub
+
+    <Fact>
     Public Sub A277sStatusColumnsAndCodeExplanationsComeFromItsSTCsAndTheShippedCodeLists()
         Dim ca As New ClaimAcknowledgement277(File.ReadAllText(DataFile("claimack.277")))
         Dim claim As ClaimDetail277 = ca.TransactionSet(0).ServiceDetail(0).PatientDetail(1).ClaimDetail(0)
@@ -32,6 +87,34 @@ Public Class ReportRulesTests
         Assert.Equal("Acknowledgement/Rejected for Invalid Information-The claim/encounter has invalid information as specified in the Status details and has been rejected.", ClaimAcknowledgement277.m_CodeSet507_StatusCategoryCode("A7"))
         Assert.Equal("Entity's National Provider Identifier (NPI).", ClaimAcknowledgement277.m_CodeSet508_StatusCode("562"))
         Assert.Equal("Billing Provider", ClaimAcknowledgement277.m_CodeSetXXX_EntityCode("85"))
+    End Sub
+
+    <Fact>
+    Public Sub A277sCodeExplanationsCoverEachServiceLineInFull()
+        ' The second claim gets two service lines; the first line's status text is as wide as the column.
+        Dim strWide As String = "Entity's street address, city, state and ZIP code do not match the payer."
+        ClaimAcknowledgement277.m_CodeSet508_StatusCode("9999") = strWide
+        Dim strData As String = File.ReadAllText(DataFile("claimack.277")).Replace("DTP*472*D8*20230111~", "DTP*472*D8*20230111~SVC*HC:99213*50~STC*A4:9999:QC*20230116*U*50~REF*FJ*1~DTP*472*D8*20230111~SVC*HC:99214*25~STC*A3:21:41*20230116*U*25~REF*FJ*2~DTP*472*D8*20230111~")
+        Dim strText As String = Flat(String.Join(vbLf, PrintedPdfs(1, "CODE EXPLANATIONS", Sub() Call New Print277(New ClaimAcknowledgement277(strData), True).Document.Print())(0)))
+        Assert.Contains("9999 " & strWide, strText)
+        Assert.Contains("A3 Acknowledgement/Returned as unprocessable claim", strText)
+        Assert.Contains("21 Missing or invalid information.", strText)
+        Assert.Contains("41 Submitter", strText)
+    End Sub
+
+    <Fact>
+    Public Sub A277PageAloneLeavesTheNextJobWhole()
+        ' John Doe's 240 more claims run over three pages. From the viewer: page 2 alone, then all.
+        Dim strClaims As String = String.Concat(Enumerable.Range(100, 240).Select(Function(i) "TRN*2*PCN" & i & "~STC*A2:20:PR*20230116*WQ*150~DTP*472*D8*20230110~"))
+        Dim strData As String = File.ReadAllText(DataFile("claimack.277")).Replace("TRN*2*PCN001~", strClaims & "TRN*2*PCN001~")
+        Dim lstPrinted As List(Of String()) = PrintedPdfs(2, "Printed From", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.ca277, strData, Point.Empty)),
+                                                                                            Sub(frm, pp)
+                                                                                                ClickTool(pp, "tsbNext")
+                                                                                                Find(Of Button)(frm, "btnPrint").PerformClick()
+                                                                                                ClickTool(pp, "tsbPrint")
+                                                                                            End Sub))
+        Assert.Equal(Flat(lstPrinted(0).Single()).Trim(), Flat(lstPrinted(1)(1)).Trim())
+        Assert.Equal(242, Text.RegularExpressions.Regex.Matches(String.Join(vbLf, lstPrinted(1)), "PCN\d{3}").Count)
     End Sub
 
     <Fact>
