@@ -104,7 +104,7 @@ Public Class ReportRulesTests
 
     <Fact>
     Public Sub A277PageAloneLeavesTheNextJobWhole()
-        ' John Doe's 240 more claims run over three pages. From the viewer: page 2 alone, then all.
+        ' John Doe's 240 more claims run over several pages. From the viewer: page 2 alone, then all.
         Dim strClaims As String = String.Concat(Enumerable.Range(100, 240).Select(Function(i) "TRN*2*PCN" & i & "~STC*A2:20:PR*20230116*WQ*150~DTP*472*D8*20230110~"))
         Dim strData As String = File.ReadAllText(DataFile("claimack.277")).Replace("TRN*2*PCN001~", strClaims & "TRN*2*PCN001~")
         Dim lstPrinted As List(Of String()) = PrintedPdfs(2, "Printed From", Sub() InViewer(Sub() Call New frmPreviewReport().ShowInApp(New PreviewOptions(PreviewOptions.PRINT_FILE_TYPE.ca277, strData, Point.Empty)),
